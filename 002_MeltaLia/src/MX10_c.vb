@@ -1,0 +1,6 @@
+''' <summary>
+''' Adds no members of its own; everything comes from Basis_c.
+''' </summary>
+Public Class MX10_c
+    Inherits MeltaLia.Basis_c
+End Class
