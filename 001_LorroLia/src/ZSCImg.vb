@@ -352,11 +352,11 @@ Public Class ZSCImg
             End If
 
             ' Info lines are written back in the order they were read, repeats included.
-            For Each str In _InfoColl
+            For Each str As String In _InfoColl
                 .WriteLine(TagInfo & str)
             Next
             .WriteLine("//Begin Unknown Tags")
-            For Each str In _UnknownTagsColl
+            For Each str As String In _UnknownTagsColl
                 .WriteLine(str)
             Next
             .WriteLine("//End Unknown Tags")

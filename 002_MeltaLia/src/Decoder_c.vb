@@ -35,7 +35,7 @@ Public Class Decoder_c : Inherits Device_c
 
         ' Every item must be a CV_c, or the loop throws an InvalidCastException.
         For Each cv As CV_c In cvColl
-            zpp.set_CV_Value(cv.Number, cv.Value)
+            zpp.CV_Value(cv.Number) = cv.Value
         Next
         'Jetzt sollten noch die CVs 7 und  65  für die Software-Version ausgelesen und gesetzt werden
 

@@ -1,0 +1,15 @@
+#!/bin/bash
+# Builds the solution and runs every test under Mono. MsgBox needs an X display: the tests run
+# under Xvfb, and each dialog is answered with its default button (Return) by xdotool.
+set -e
+cd "$(dirname "$0")"
+export MONO_IOMAP=all
+dotnet build Backend.sln -v q -nologo
+export DISPLAY=:${TEST_DISPLAY:-97}
+Xvfb "$DISPLAY" -screen 0 1024x768x24 >/dev/null 2>&1 &
+XVFB=$!
+( while sleep 0.5; do xdotool key Return >/dev/null 2>&1; done ) &
+KEYS=$!
+trap 'kill $KEYS $XVFB 2>/dev/null' EXIT
+sleep 1
+dotnet test Backend.sln --no-build -nologo
