@@ -12,4 +12,4 @@ XVFB=$!
 KEYS=$!
 trap 'kill $KEYS $XVFB 2>/dev/null' EXIT
 sleep 1
-dotnet test Backend.sln --no-build -nologo
+dotnet test Backend.sln --no-build -nologo -m:1

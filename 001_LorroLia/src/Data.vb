@@ -732,9 +732,6 @@ Public Class DatenHandlingSound
         Dim i As Integer
         With reader
             Do While reader.Read
-                item.cvmask = 0
-                item.erklaerungD = ""
-                item.erklaerungE = ""
                 Select Case .NodeType
                     Case Xml.XmlNodeType.Element
                         tmpName = .Name
@@ -744,6 +741,10 @@ Public Class DatenHandlingSound
                                 reader.MoveToNextAttribute()
                                 tmpCVsets = reader.Value
                             Case "CV"
+                                item.cvset = [Enum].Parse(GetType(CV_c.CVsets), tmpCVsets)
+                                item.cvmask = 0
+                                item.erklaerungD = ""
+                                item.erklaerungE = ""
                                 If .AttributeCount > 0 Then
                                     Do While reader.MoveToNextAttribute()
                                         Select Case reader.Name
@@ -757,9 +758,9 @@ Public Class DatenHandlingSound
                                     Loop
                                 End If
                             Case "D"
-                                item.erklaerungD = reader.Value
+                                item.erklaerungD = reader.ReadString()
                             Case "E"
-                                item.erklaerungE = reader.Value
+                                item.erklaerungE = reader.ReadString()
                                 ' Sound_array_E(num) indexes by list position, so num must be
                                 ' below Sound_array_E.Count. The entry at that position is
                                 ' replaced.
