@@ -5,7 +5,7 @@ Public Class DBManager
     Private Beschreibung As New ZIMOSWDBDataSet.BeschreibungDataTable
     Private ProduktTyp As New ZIMOSWDBDataSet.ProduktTypDataTable
 
-    Dim myOleDbConnection As New OleDbConnection
+    Dim myOleDbConnection As OleDbConnection
     Dim cct As String = ControlChars.Tab
 
     '##############################################
@@ -25,6 +25,7 @@ Public Class DBManager
     Public WriteOnly Property connectString As String
         Set(ByVal Value As String)
 
+            Me.myOleDbConnection = New OleDbConnection
             Me.myOleDbConnection.ConnectionString = My.Settings.ZIMODBconnFirst & Value
             Try
                 Me.myOleDbConnection.Open()
@@ -295,7 +296,7 @@ Public Class DBManager
                 'Wird benötigt um den destination pfad zu erstellen..
                 Dim fileName As String = System.IO.Path.GetFileName(sourfile)
                 'in den Pfad die Website zuschreiben.
-                destfile = "ftp://www.vendor.example/update/" & fileName
+                destfile = "ftp://" & My.Settings.UpdateServer & "/update/" & fileName
                 My.Computer.Network.UploadFile(sourfile, destfile, "<FTP_USER>", "<FTP_PASSWORD>", True, 1000)
                 MsgBox("Datei erfolgreich hochgeladen")
                 Exit Do 'den loop beenden
@@ -359,11 +360,11 @@ Public Class DBManager
         Dim SWVersion As String = "\SWVersion.xml"
         Dim BeschreibungsXML As String = "\Beschreibung.xml"
         Dim ProduktTypXML As String = "\ProduktTyp.xml"
-        Dim talrotoURL As String = "http://www.vendor.example/update/"
+        Dim talrotoURL As String = "http://" & My.Settings.UpdateServer & "/update/"
         Dim can_ping As Boolean = False
 
         Try ' um es mit einem ping.. sollte die *Seite mal offline sein funktioniert es trotzdem..
-            can_ping = My.Computer.Network.Ping("www.vendor.example")
+            can_ping = My.Computer.Network.Ping(My.Settings.UpdateServer)
         Catch ex As Exception
             can_ping = False
         End Try
@@ -379,7 +380,7 @@ Public Class DBManager
                 DBState_ = DBAnzeigeState.Fail
             End Try
         Else
-            MsgBox("konnte www.vendor.example leider nicht erreichen!", MsgBoxStyle.Critical)
+            MsgBox("konnte " & My.Settings.UpdateServer & " leider nicht erreichen!", MsgBoxStyle.Critical)
             DBState_ = DBAnzeigeState.Fail
         End If
     End Sub
@@ -428,7 +429,7 @@ Public Class DBManager
             Dim localFile As String = Downloadpath & "\" & row.FileLink
             If Not IsInDownloadFolder(localFile) Then Continue For
             If Not System.IO.File.Exists(localFile) Then
-                My.Computer.Network.DownloadFile("http://www.vendor.example/update/" & row.FileLink, localFile, _
+                My.Computer.Network.DownloadFile("http://" & My.Settings.UpdateServer & "/update/" & row.FileLink, localFile, _
                                 "", "", False, 100000, True)
             End If
         Next

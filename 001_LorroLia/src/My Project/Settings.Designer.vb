@@ -44,6 +44,17 @@ Namespace My
                 Me("ZIMOP_pfad") = value
             End Set
         End Property
+
+        <Global.System.Configuration.UserScopedSettingAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("www.vendor.example")> _
+        Public Property UpdateServer() As String
+            Get
+                Return CType(Me("UpdateServer"), String)
+            End Get
+            Set(ByVal value As String)
+                Me("UpdateServer") = value
+            End Set
+        End Property
     End Class
 End Namespace
 
