@@ -5,6 +5,9 @@ set -e
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
 dotnet build Backend.sln -v q -nologo
+# The serial line: Mono's SerialPort opens the pty that socat links as /dev/ttyUSB0 through this shim.
+gcc -shared -fPIC -o stubs/serial/ptyshim.so stubs/serial/ptyshim.c -ldl
+export LD_PRELOAD=$PWD/stubs/serial/ptyshim.so
 export DISPLAY=:${TEST_DISPLAY:-97}
 Xvfb "$DISPLAY" -screen 0 1024x768x24 >/dev/null 2>&1 &
 XVFB=$!
@@ -12,4 +15,6 @@ XVFB=$!
 KEYS=$!
 trap 'kill $KEYS $XVFB 2>/dev/null' EXIT
 sleep 1
-dotnet test Backend.sln --no-build -nologo -m:1
+# The port scans write to every listed port: they run where /dev/ttyS0, the machine's own port, is
+# hidden behind /dev/null.
+unshare -m sh -c 'mount --bind /dev/null /dev/ttyS0 && exec dotnet test Backend.sln --no-build -nologo -m:1'

@@ -78,6 +78,10 @@ Public Class Basis_alt_c
     End Enum
     Protected WithEvents StillAliveTimer As New Timers.Timer
     Protected WithEvents AskPort30ms As New Timers.Timer
+    ''' <summary>
+    ''' Mono never raises DataReceived, so there the port is polled instead.
+    ''' </summary>
+    Private MonoPoll As New Timers.Timer(5)
 
     ''' <summary>
     ''' Returns the count boxed as Object; transmitted_bytes gives the same value typed as Integer.
@@ -427,6 +431,7 @@ gefunden:
         ' The receive handler is attached only now, so it cannot take bytes from replies that the
         ' query reads itself. After this the keep-alive runs every 2500 ms.
         AddHandler comPort.DataReceived, AddressOf recive_data_handler
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then AddHandler MonoPoll.Elapsed, AddressOf recive_data_handler : MonoPoll.Start()
         StillAliveTimer.Interval = 2500
         StillAliveTimer.Start()
         Return False
@@ -595,6 +600,7 @@ error_:
             writeTXT(dup_end)
         End If
         Threading.Thread.Sleep(15)
+        MonoPoll.Stop()
 
         Try
             comPort.DiscardInBuffer()
@@ -651,6 +657,7 @@ error_:
             If comPort.IsOpen Then
                 comPort.Write(Data, offset, Lenght)
                 AddtoTransmitted(Data.Length)
+                DataPool_c.GetInstance.sniff(Data, DataPool_c.in_out_e.schreiben)
             End If
         Catch ex As Exception
 
@@ -662,6 +669,7 @@ error_:
             If comPort.IsOpen Then
                 comPort.Write(Data, 0, Data.Length)
                 AddtoTransmitted(Data.Length)
+                DataPool_c.GetInstance.sniff(Data, DataPool_c.in_out_e.schreiben)
             End If
         Catch ex As Exception
 
@@ -674,6 +682,7 @@ error_:
             If comPort.IsOpen Then
                 comPort.Write(databyte, 0, 1)
                 AddtoTransmitted(1)
+                DataPool_c.GetInstance.sniff(databyte, DataPool_c.in_out_e.schreiben)
             End If
         Catch ex As Exception
         End Try
@@ -825,6 +834,7 @@ error_:
                     Stop
                 End If
 
+                DataPool_c.GetInstance.sniff(frame_, DataPool_c.in_out_e.lesen)
                 Daten_Auswerten(frame_)
                 Static lastframe As Byte()
                 lastframe = New Byte(30) {}

@@ -207,6 +207,9 @@ Public Class Controller
     'Gerät gefunden... was jetzt
     Private Sub int_basisgefunden() Handles basis.Basisgerät_gefunden
         Me._connectTime = Date.Now
+        Me.DataPool.comport = basis.PortName
+        Me.DataPool.comspeed = basis.BaudRate
+        Me.DataPool.handschake = basis.Handshake
         Select Case basis.myTyp
             Case Is = Device_c.DeviceType.MX1, Device_c.DeviceType.MX1_2000, Device_c.DeviceType.MX1EC
                 Me._momAktivität = State_e.BasisgerätGefunden

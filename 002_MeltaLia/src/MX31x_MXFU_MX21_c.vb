@@ -117,6 +117,7 @@ Public Class MX31x_MXFU_MX21_c
         Static ack As Byte
         Dim testframe() As Byte = New Byte(0) {}
         If (anstoßen = 1) Then
+            state = State_e.Update
             datenbereitstellen_Fahrpult(FWFile)
             anstoßen = 2
             ' The reset takes the row count before the 4 trailing lines are subtracted below, so

@@ -1,0 +1,200 @@
+Imports System.IO
+Imports Xunit
+Imports MeltaLia
+
+Public Class BaseStationTests
+
+    Private Const Handhelds As String = "--handheld 35-3-5.31 --handheld 33-4-2.10 --handheld 36-9-1.2"
+
+    Private Shared Function Verbunden(ByVal c As Controller) As Boolean
+        BaseStationLine.Warte(60, Function() c.CurrentAction = Controller.State_e.BasisgerätGefunden OrElse c.CurrentAction = Controller.State_e.KeineVerbindung)
+        Return c.CurrentAction = Controller.State_e.BasisgerätGefunden
+    End Function
+
+    Private Shared Function Verbinde(ByVal c As Controller) As Boolean
+        c.connectTOBasis(BaseStationLine.Port, IO.Ports.Handshake.None)
+        Return Verbunden(c)
+    End Function
+
+    ''' <summary>Runs the four handheld searches and waits until the last one is done.</summary>
+    Private Shared Sub Suche(ByVal c As Controller)
+        c.sucheFahrpult(True, True, True, True)
+        Dim ruhig As Date = Date.Now
+        BaseStationLine.Warte(30, Function()
+                                      If c.CurrentAction <> Controller.State_e.FahrpulteSucheAbgeschlossen Then ruhig = Date.Now
+                                      Return Date.Now - ruhig > TimeSpan.FromSeconds(1)
+                                  End Function)
+    End Sub
+
+    ''' <summary>The data bytes of FirmwareFiles.HexText(zeilen), in order.</summary>
+    Private Shared Function HexDaten(ByVal zeilen As Integer) As Byte()
+        Return Enumerable.Range(0, zeilen * 16).Select(Function(x) CByte(x And 255)).ToArray()
+    End Function
+
+    ''' <summary>The data bytes of the firmware rows the stand-in took.</summary>
+    Private Shared Function ZeilenDaten(ByVal rows As Byte()) As Byte()
+        Return Enumerable.Range(0, rows.Length \ 21).SelectMany(Function(r) rows.Skip(r * 21 + 4).Take(16)).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub ScanFindsTheBaseAndItsData()
+        Using line As New BaseStationLine("--model 1 --sw 4.5 --can 7")
+            Dim c As New Controller
+            c.connectTOBasis()
+            Assert.True(Verbunden(c))
+            Assert.Equal(Device_c.DeviceType.MX1_2000, c.getBasis.getTyp)
+            Assert.Equal("MX1 2000", c.getBasis.myAnzeigeTyp)
+            Assert.Equal({4S, 5S, 7S}, {c.getBasis.getSWHauptNr, c.getBasis.getSWNebenNr, c.getBasis.getCanNum})
+            c.getBasis.ClosePort()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ForcedPortFindsTheBase()
+        Using line As New BaseStationLine("--model 2 --sw 3.1 --can 12")
+            Dim c As New Controller
+            Assert.True(Verbinde(c))
+            Assert.Equal(Device_c.DeviceType.MX1EC, c.getBasis.getTyp)
+            Assert.Equal({3S, 1S, 12S}, {c.getBasis.getSWHauptNr, c.getBasis.getSWNebenNr, c.getBasis.getCanNum})
+            c.getBasis.ClosePort()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ScanWithoutABaseEndsWithoutConnection()
+        Dim c As New Controller
+        c.connectTOBasis()
+        Assert.False(Verbunden(c))
+    End Sub
+
+    <Fact>
+    Public Sub SearchFindsEveryHandheld()
+        Using line As New BaseStationLine("--model 2 --sw 3.1 --can 12 " & Handhelds)
+            Dim c As New Controller
+            Assert.True(Verbinde(c))
+            Suche(c)
+            Assert.Equal(Controller.State_e.FahrpulteSucheAbgeschlossen, c.CurrentAction)
+            Dim gefunden = c.getDevice.Cast(Of MX31x_MXFU_MX21_c).Where(Function(d) d IsNot Nothing).Select(Function(d) d.getTypInText & " " & d.getCanNum & " " & d.getSWHauptNr & "." & d.getSWNebenNr)
+            Assert.Equal({"MX31 3 5.31", "MX21 4 10.0", "MX31ZL 9 1.2"}, gefunden)
+            c.getBasis.ClosePort()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub BaseFirmwareRowsArriveInOrder()
+        ZipInFWDir("MX1FW_EC0408.zip", "mx1_ec.hex", HexText(40))
+        Using line As New BaseStationLine("--model 2 --sw 3.1 --can 12")
+            Dim c As New Controller
+            Assert.True(Verbinde(c))
+            c.updateMX1("MX1FW_EC0408.zip")
+            Assert.True(BaseStationLine.Warte(60, Function() c.GlobalProgress = 100))
+            Assert.Equal(HexDaten(40), ZeilenDaten(line.Empfangen("rows.bin")))
+            c.getBasis.ClosePort()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RevivedBaseTakesTheRows()
+        ZipInFWDir("MX1FW_2K0409.zip", "mx1_2k.hex", HexText(20))
+        Using line As New BaseStationLine("--boot")
+            Dim c As New Controller
+            Assert.True(c.reanimierenMX1Vorbereiten("MX1FW_2K0409.zip", Device_c.DeviceType.MX1_2000, BaseStationLine.Port))
+            c.reanimierenMX1Start()
+            Assert.True(BaseStationLine.Warte(60, Function() c.GlobalProgress = 100))
+            Assert.Equal(HexDaten(20), ZeilenDaten(line.Empfangen("rows.bin")))
+            c.getBasis.ClosePort()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub HandheldUpdateSendsTheFirmware()
+        ZipInFWDir("mx31_firmware_0532.zip", "mx31_0532.hex", HexText(12))
+        Using line As New BaseStationLine("--model 2 --sw 3.1 --can 12 " & Handhelds)
+            Dim c As New Controller
+            Assert.False(c.updateFahrbult("mx31_firmware_0532.zip", 3))
+            Assert.True(Verbinde(c))
+            Suche(c)
+            c.updateFahrbult("mx31_firmware_0532.zip", 3)
+            Assert.Equal(Controller.State_e.updateFahrpult, c.CurrentAction)
+            Assert.True(BaseStationLine.Warte(60, Function() c.CurrentAction = Controller.State_e.FahrpulteSucheAbgeschlossen))
+            Assert.Equal(HexDaten(12), line.Empfangen("handheld-3.bin"))
+            ' A second transfer to the same handheld runs as well.
+            File.Delete(Path.Combine(line.Ordner, "handheld-3.bin"))
+            c.updateFahrbult("mx31_firmware_0532.zip", 3)
+            Assert.True(BaseStationLine.Warte(60, Function() c.CurrentAction = Controller.State_e.FahrpulteSucheAbgeschlossen))
+            Assert.Equal(HexDaten(12), line.Empfangen("handheld-3.bin"))
+            c.getBasis.ClosePort()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LanguagesReachTheHandheld()
+        Dim ordner As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+        Directory.CreateDirectory(ordner)
+        Dim zeilen As String() = {"Deutsch", "10 Start", "12 Einstellungen", "08 Lokomotive", "16 Fahrstrasse", "05 Zu lang"}
+        Dim zip As String = Path.Combine(ordner, "sprache.zip")
+        Using archiv As Compression.ZipArchive = Compression.ZipFile.Open(zip, Compression.ZipArchiveMode.Create)
+            Using w As New StreamWriter(archiv.CreateEntry("deutsch.mxt").Open(), Text.Encoding.Default)
+                w.Write(String.Join(vbCrLf, zeilen) & vbCrLf)
+            End Using
+        End Using
+        ' Each line as SprachenLaden prepares it: its length byte, the text cut or padded with spaces
+        ' to that length less one, and a NUL.
+        Dim erwartet As New List(Of Byte)
+        For Each z As String In zeilen.Skip(1)
+            Dim laenge As Integer = CInt(z.Substring(0, 2))
+            Dim text As String = z.Substring(3).PadRight(laenge - 1).Substring(0, laenge - 1)
+            erwartet.Add(CByte(laenge))
+            erwartet.AddRange(System.Text.Encoding.ASCII.GetBytes(text))
+            erwartet.Add(0)
+        Next
+        Using line As New BaseStationLine("--model 2 --sw 3.1 --can 12 " & Handhelds)
+            Dim c As New Controller
+            Assert.True(Verbinde(c))
+            Suche(c)
+            c.ladeSprachen(zip, 3, 1)
+            Assert.True(BaseStationLine.Warte(60, Function() c.CurrentAction = Controller.State_e.FahrpulteSucheAbgeschlossen))
+            Dim empfangen As Byte() = line.Empfangen("handheld-3.bin")
+            Assert.Equal(erwartet, empfangen.Take(erwartet.Count))
+            Assert.True(empfangen.Length - erwartet.Count < 8 AndAlso empfangen.Skip(erwartet.Count).All(Function(b) b = 0))
+            c.getBasis.ClosePort()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RevivedHandheldTakesTheFirmware()
+        ZipInFWDir("mx31_firmware_0533.zip", "mx31_0533.hex", HexText(6))
+        Using line As New BaseStationLine("--model 2 --sw 3.1 --can 12 " & Handhelds)
+            Dim c As New Controller
+            Assert.True(Verbinde(c))
+            c.reanimierenFahrpult("mx31_firmware_0533.zip", Device_c.DeviceType.MX31)
+            Assert.True(BaseStationLine.Warte(60, Function() c.CurrentAction = Controller.State_e.FahrpulteSucheAbgeschlossen))
+            Assert.Equal(HexDaten(6), line.Empfangen("handheld-3.bin"))
+            c.getBasis.ClosePort()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ConnectionDataAndSniffLogAreSaved()
+        Directory.CreateDirectory(DataPool_c.getDataDir)
+        File.Delete(DataPool_c.getDataDir & "\sniff.txt")
+        Global.MeltaLia.My.MySettings.Default.sniff = True
+        Try
+            Using line As New BaseStationLine("--model 2 --sw 3.1 --can 12 " & Handhelds)
+                Dim c As New Controller
+                Assert.True(Verbinde(c))
+                Suche(c)
+                DataPool_c.GetInstance.sichereDaten()
+                c.getBasis.ClosePort()
+            End Using
+        Finally
+            Global.MeltaLia.My.MySettings.Default.sniff = False
+        End Try
+        Dim daten As XElement = XElement.Load(DataPool_c.getDataDir & "\ZIRC.xml").Element("Verbindungsdaten")
+        Assert.Equal({BaseStationLine.Port, "38400", "2"}, {daten.@ComPort, daten.@ComSpeed, daten.@Handshake})
+        Dim log As String = File.ReadAllText(DataPool_c.getDataDir & "\sniff.txt")
+        Assert.Contains("Write 01 01 ", log)
+        Assert.Contains("Read  01 01 ", log)
+    End Sub
+
+End Class
