@@ -8,6 +8,8 @@ dotnet build Backend.sln -v q -nologo
 # The serial line: Mono's SerialPort opens the pty that socat links as /dev/ttyUSB0 through this shim.
 gcc -shared -fPIC -o stubs/serial/ptyshim.so stubs/serial/ptyshim.c -ldl
 export LD_PRELOAD=$PWD/stubs/serial/ptyshim.so
+# RTS and DTR changes reach the decoder programmer stand-in through this FIFO.
+export PTY_LINES=/tmp/ptylines.$$
 export DISPLAY=:${TEST_DISPLAY:-97}
 Xvfb "$DISPLAY" -screen 0 1024x768x24 >/dev/null 2>&1 &
 XVFB=$!

@@ -659,7 +659,7 @@ Public Class Decup_c
     Public Overrides Function Reanimieren() As Boolean
         Stop
         Me.BlindProgramieren = True
-        Me.UpdateDatenBereitstellen("G:\TALROTO\FWdir\DecoderSW\DS100226.zsu")
+        Me.UpdateDatenBereitstellen(_updateFile)
         Me.DatenLaden()
 
     End Function

@@ -7,12 +7,12 @@ Public Class BaseStationTests
     Private Const Handhelds As String = "--handheld 35-3-5.31 --handheld 33-4-2.10 --handheld 36-9-1.2"
 
     Private Shared Function Verbunden(ByVal c As Controller) As Boolean
-        BaseStationLine.Warte(60, Function() c.CurrentAction = Controller.State_e.BasisgerätGefunden OrElse c.CurrentAction = Controller.State_e.KeineVerbindung)
+        StandInLine.Warte(60, Function() c.CurrentAction = Controller.State_e.BasisgerätGefunden OrElse c.CurrentAction = Controller.State_e.KeineVerbindung)
         Return c.CurrentAction = Controller.State_e.BasisgerätGefunden
     End Function
 
     Private Shared Function Verbinde(ByVal c As Controller) As Boolean
-        c.connectTOBasis(BaseStationLine.Port, IO.Ports.Handshake.None)
+        c.connectTOBasis(StandInLine.Port, IO.Ports.Handshake.None)
         Return Verbunden(c)
     End Function
 
@@ -20,7 +20,7 @@ Public Class BaseStationTests
     Private Shared Sub Suche(ByVal c As Controller)
         c.sucheFahrpult(True, True, True, True)
         Dim ruhig As Date = Date.Now
-        BaseStationLine.Warte(30, Function()
+        StandInLine.Warte(30, Function()
                                       If c.CurrentAction <> Controller.State_e.FahrpulteSucheAbgeschlossen Then ruhig = Date.Now
                                       Return Date.Now - ruhig > TimeSpan.FromSeconds(1)
                                   End Function)
@@ -38,7 +38,7 @@ Public Class BaseStationTests
 
     <Fact>
     Public Sub ScanFindsTheBaseAndItsData()
-        Using line As New BaseStationLine("--model 1 --sw 4.5 --can 7")
+        Using line As New StandInLine("--model 1 --sw 4.5 --can 7")
             Dim c As New Controller
             c.connectTOBasis()
             Assert.True(Verbunden(c))
@@ -51,7 +51,7 @@ Public Class BaseStationTests
 
     <Fact>
     Public Sub ForcedPortFindsTheBase()
-        Using line As New BaseStationLine("--model 2 --sw 3.1 --can 12")
+        Using line As New StandInLine("--model 2 --sw 3.1 --can 12")
             Dim c As New Controller
             Assert.True(Verbinde(c))
             Assert.Equal(Device_c.DeviceType.MX1EC, c.getBasis.getTyp)
@@ -69,7 +69,7 @@ Public Class BaseStationTests
 
     <Fact>
     Public Sub SearchFindsEveryHandheld()
-        Using line As New BaseStationLine("--model 2 --sw 3.1 --can 12 " & Handhelds)
+        Using line As New StandInLine("--model 2 --sw 3.1 --can 12 " & Handhelds)
             Dim c As New Controller
             Assert.True(Verbinde(c))
             Suche(c)
@@ -83,11 +83,11 @@ Public Class BaseStationTests
     <Fact>
     Public Sub BaseFirmwareRowsArriveInOrder()
         ZipInFWDir("MX1FW_EC0408.zip", "mx1_ec.hex", HexText(40))
-        Using line As New BaseStationLine("--model 2 --sw 3.1 --can 12")
+        Using line As New StandInLine("--model 2 --sw 3.1 --can 12")
             Dim c As New Controller
             Assert.True(Verbinde(c))
             c.updateMX1("MX1FW_EC0408.zip")
-            Assert.True(BaseStationLine.Warte(60, Function() c.GlobalProgress = 100))
+            Assert.True(StandInLine.Warte(60, Function() c.GlobalProgress = 100))
             Assert.Equal(HexDaten(40), ZeilenDaten(line.Empfangen("rows.bin")))
             c.getBasis.ClosePort()
         End Using
@@ -96,11 +96,11 @@ Public Class BaseStationTests
     <Fact>
     Public Sub RevivedBaseTakesTheRows()
         ZipInFWDir("MX1FW_2K0409.zip", "mx1_2k.hex", HexText(20))
-        Using line As New BaseStationLine("--boot")
+        Using line As New StandInLine("--boot")
             Dim c As New Controller
-            Assert.True(c.reanimierenMX1Vorbereiten("MX1FW_2K0409.zip", Device_c.DeviceType.MX1_2000, BaseStationLine.Port))
+            Assert.True(c.reanimierenMX1Vorbereiten("MX1FW_2K0409.zip", Device_c.DeviceType.MX1_2000, StandInLine.Port))
             c.reanimierenMX1Start()
-            Assert.True(BaseStationLine.Warte(60, Function() c.GlobalProgress = 100))
+            Assert.True(StandInLine.Warte(60, Function() c.GlobalProgress = 100))
             Assert.Equal(HexDaten(20), ZeilenDaten(line.Empfangen("rows.bin")))
             c.getBasis.ClosePort()
         End Using
@@ -109,19 +109,19 @@ Public Class BaseStationTests
     <Fact>
     Public Sub HandheldUpdateSendsTheFirmware()
         ZipInFWDir("mx31_firmware_0532.zip", "mx31_0532.hex", HexText(12))
-        Using line As New BaseStationLine("--model 2 --sw 3.1 --can 12 " & Handhelds)
+        Using line As New StandInLine("--model 2 --sw 3.1 --can 12 " & Handhelds)
             Dim c As New Controller
             Assert.False(c.updateFahrbult("mx31_firmware_0532.zip", 3))
             Assert.True(Verbinde(c))
             Suche(c)
             c.updateFahrbult("mx31_firmware_0532.zip", 3)
             Assert.Equal(Controller.State_e.updateFahrpult, c.CurrentAction)
-            Assert.True(BaseStationLine.Warte(60, Function() c.CurrentAction = Controller.State_e.FahrpulteSucheAbgeschlossen))
+            Assert.True(StandInLine.Warte(60, Function() c.CurrentAction = Controller.State_e.FahrpulteSucheAbgeschlossen))
             Assert.Equal(HexDaten(12), line.Empfangen("handheld-3.bin"))
             ' A second transfer to the same handheld runs as well.
             File.Delete(Path.Combine(line.Ordner, "handheld-3.bin"))
             c.updateFahrbult("mx31_firmware_0532.zip", 3)
-            Assert.True(BaseStationLine.Warte(60, Function() c.CurrentAction = Controller.State_e.FahrpulteSucheAbgeschlossen))
+            Assert.True(StandInLine.Warte(60, Function() c.CurrentAction = Controller.State_e.FahrpulteSucheAbgeschlossen))
             Assert.Equal(HexDaten(12), line.Empfangen("handheld-3.bin"))
             c.getBasis.ClosePort()
         End Using
@@ -148,12 +148,12 @@ Public Class BaseStationTests
             erwartet.AddRange(System.Text.Encoding.ASCII.GetBytes(text))
             erwartet.Add(0)
         Next
-        Using line As New BaseStationLine("--model 2 --sw 3.1 --can 12 " & Handhelds)
+        Using line As New StandInLine("--model 2 --sw 3.1 --can 12 " & Handhelds)
             Dim c As New Controller
             Assert.True(Verbinde(c))
             Suche(c)
             c.ladeSprachen(zip, 3, 1)
-            Assert.True(BaseStationLine.Warte(60, Function() c.CurrentAction = Controller.State_e.FahrpulteSucheAbgeschlossen))
+            Assert.True(StandInLine.Warte(60, Function() c.CurrentAction = Controller.State_e.FahrpulteSucheAbgeschlossen))
             Dim empfangen As Byte() = line.Empfangen("handheld-3.bin")
             Assert.Equal(erwartet, empfangen.Take(erwartet.Count))
             Assert.True(empfangen.Length - erwartet.Count < 8 AndAlso empfangen.Skip(erwartet.Count).All(Function(b) b = 0))
@@ -164,11 +164,11 @@ Public Class BaseStationTests
     <Fact>
     Public Sub RevivedHandheldTakesTheFirmware()
         ZipInFWDir("mx31_firmware_0533.zip", "mx31_0533.hex", HexText(6))
-        Using line As New BaseStationLine("--model 2 --sw 3.1 --can 12 " & Handhelds)
+        Using line As New StandInLine("--model 2 --sw 3.1 --can 12 " & Handhelds)
             Dim c As New Controller
             Assert.True(Verbinde(c))
             c.reanimierenFahrpult("mx31_firmware_0533.zip", Device_c.DeviceType.MX31)
-            Assert.True(BaseStationLine.Warte(60, Function() c.CurrentAction = Controller.State_e.FahrpulteSucheAbgeschlossen))
+            Assert.True(StandInLine.Warte(60, Function() c.CurrentAction = Controller.State_e.FahrpulteSucheAbgeschlossen))
             Assert.Equal(HexDaten(6), line.Empfangen("handheld-3.bin"))
             c.getBasis.ClosePort()
         End Using
@@ -180,7 +180,7 @@ Public Class BaseStationTests
         File.Delete(DataPool_c.getDataDir & "\sniff.txt")
         Global.MeltaLia.My.MySettings.Default.sniff = True
         Try
-            Using line As New BaseStationLine("--model 2 --sw 3.1 --can 12 " & Handhelds)
+            Using line As New StandInLine("--model 2 --sw 3.1 --can 12 " & Handhelds)
                 Dim c As New Controller
                 Assert.True(Verbinde(c))
                 Suche(c)
@@ -191,7 +191,7 @@ Public Class BaseStationTests
             Global.MeltaLia.My.MySettings.Default.sniff = False
         End Try
         Dim daten As XElement = XElement.Load(DataPool_c.getDataDir & "\ZIRC.xml").Element("Verbindungsdaten")
-        Assert.Equal({BaseStationLine.Port, "38400", "2"}, {daten.@ComPort, daten.@ComSpeed, daten.@Handshake})
+        Assert.Equal({StandInLine.Port, "38400", "2"}, {daten.@ComPort, daten.@ComSpeed, daten.@Handshake})
         Dim log As String = File.ReadAllText(DataPool_c.getDataDir & "\sniff.txt")
         Assert.Contains("Write 01 01 ", log)
         Assert.Contains("Read  01 01 ", log)

@@ -2,20 +2,21 @@ Imports System.Diagnostics
 Imports System.IO
 
 ''' <summary>
-''' The serial line with the base station stand-in behind it: socat links a pty as /dev/ttyUSB0 and
-''' runs the stand-in on its other end. The test process runs with the line shim in LD_PRELOAD and
-''' in the mount namespace that hides /dev/ttyS0 (run-tests.sh).
+''' The serial line with a device stand-in behind it (the base station, or the decoder programmer with
+''' its decoder): socat links a pty as /dev/ttyUSB0 and runs the stand-in on its other end. The test
+''' process runs with the line shim in LD_PRELOAD and in the mount namespace that hides /dev/ttyS0
+''' (run-tests.sh).
 ''' </summary>
-Public Class BaseStationLine
+Public Class StandInLine
     Implements IDisposable
 
     Public Const Port As String = "/dev/ttyUSB0"
     Public ReadOnly Ordner As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
     Private ReadOnly socat As Process
 
-    Public Sub New(ByVal argumente As String)
+    Public Sub New(ByVal argumente As String, Optional ByVal programm As String = "BaseStation.exe")
         Directory.CreateDirectory(Ordner)
-        Dim exe As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "BaseStation.exe")
+        Dim exe As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, programm)
         socat = Process.Start(New ProcessStartInfo("socat", "pty,raw,echo=0,link=" & Port & " ""EXEC:mono " & exe & " " & argumente & " --out " & Ordner & """") With {.UseShellExecute = False})
         Warte(10, Function() File.Exists(Port))
         Threading.Thread.Sleep(500)
