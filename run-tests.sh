@@ -15,7 +15,7 @@ Xvfb "$DISPLAY" -screen 0 1024x768x24 >/dev/null 2>&1 &
 XVFB=$!
 ( while sleep 0.5; do xdotool key Return >/dev/null 2>&1; done ) &
 KEYS=$!
-trap 'kill $KEYS $XVFB 2>/dev/null' EXIT
+trap 'kill $KEYS $XVFB 2>/dev/null; rm -f $PTY_LINES' EXIT
 sleep 1
 # The port scans write to every listed port: they run where /dev/ttyS0, the machine's own port, is
 # hidden behind /dev/null.

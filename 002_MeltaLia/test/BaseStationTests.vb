@@ -96,7 +96,8 @@ Public Class BaseStationTests
     <Fact>
     Public Sub RevivedBaseTakesTheRows()
         ZipInFWDir("MX1FW_2K0409.zip", "mx1_2k.hex", HexText(20))
-        Using line As New StandInLine("--boot")
+        ' The stand-in refuses each row once, so every row is sent again before it is taken.
+        Using line As New StandInLine("--boot --nak 1")
             Dim c As New Controller
             Assert.True(c.reanimierenMX1Vorbereiten("MX1FW_2K0409.zip", Device_c.DeviceType.MX1_2000, StandInLine.Port))
             c.reanimierenMX1Start()

@@ -7,6 +7,7 @@
 ' ARGS: --model 1|2|3 (MX1 2000, MX1 EC, MX31ZL base) --sw H.N --can N --out FOLDER
 '       --handheld TYPE-CAN-H.N (TYPE 33 MX21, 34 MXFU, 35 MX31, 36 MX31ZL; repeatable)
 '       --boot (starts as a base in its boot loader, for the revive)
+'       --nak K (refuses each firmware row K times before it takes it)
 ' It answers the port scan ("Z" CR), the identification and the handheld search, plays each
 ' handheld's side of an update, revive or language load, and takes the base's own firmware rows.
 ' What it receives is kept in FOLDER: rows.bin (the accepted 21-byte firmware rows, in order) and
@@ -30,6 +31,8 @@ Module BaseStation
     Private ordner As String = "."
     Private ReadOnly handhelds As New List(Of Byte())
     Private bootModus As Boolean = False
+    Private nakVorAck As Integer = 0
+    Private verweigert As Integer = 0
     Private frameID As Byte = 0
 
     ' The handheld transfer in progress.
@@ -51,6 +54,7 @@ Module BaseStation
                     Dim t As String() = args(i + 1).Split("-"c)
                     handhelds.Add({CByte(t(0)), CByte(t(1)), CByte(t(2).Split("."c)(0)), CByte(t(2).Split("."c)(1))})
                 Case "--boot" : bootModus = True
+                Case "--nak" : nakVorAck = CInt(args(i + 1))
             End Select
         Next
         Directory.CreateDirectory(ordner)
@@ -114,12 +118,14 @@ Module BaseStation
         For i As Integer = 1 To 19
             summe += zeile(i)
         Next
-        If (summe And 255) = zeile(20) Then
+        If (summe And 255) = zeile(20) AndAlso verweigert >= nakVorAck Then
+            verweigert = 0
             Using rows As New FileStream(Path.Combine(ordner, "rows.bin"), FileMode.Append)
                 rows.Write(zeile, 0, zeile.Length)
             End Using
             Sende({ACK})
         Else
+            verweigert += 1
             Sende({NAK})
         End If
     End Sub
