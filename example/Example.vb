@@ -5,7 +5,7 @@ Imports MeltaLia
 
 Module Example
 
-    Private Function Warte(ByVal c As Controller, ByVal sekunden As Integer, ByVal fertig As Func(Of Boolean)) As Boolean
+    Private Function Warte(ByVal sekunden As Integer, ByVal fertig As Func(Of Boolean)) As Boolean
         Dim ende As Date = Date.Now.AddSeconds(sekunden)
         Do Until fertig() OrElse Date.Now > ende
             Threading.Thread.Sleep(100)
@@ -19,7 +19,7 @@ Module Example
             .Protokolldelegate = Sub(s) Console.Error.WriteLine(s)}
         Dim c As New Controller
         c.connectTOBasis(args(0), IO.Ports.Handshake.None)
-        Warte(c, 60, Function() c.CurrentAction = Controller.State_e.BasisgerätGefunden OrElse c.CurrentAction = Controller.State_e.KeineVerbindung)
+        Warte(60, Function() c.CurrentAction = Controller.State_e.BasisgerätGefunden OrElse c.CurrentAction = Controller.State_e.KeineVerbindung)
         If c.CurrentAction <> Controller.State_e.BasisgerätGefunden Then
             Console.WriteLine("Kein Basisgerät an " & args(0))
             Environment.Exit(1)
@@ -30,7 +30,7 @@ Module Example
         c.sucheFahrpult(True, True, True, True)
         ' The four searches run one after another; the last one leaves the state at rest.
         Dim ruhig As Date = Date.Now
-        Warte(c, 30, Function()
+        Warte(30, Function()
                          If c.CurrentAction <> Controller.State_e.FahrpulteSucheAbgeschlossen Then ruhig = Date.Now
                          Return Date.Now - ruhig > TimeSpan.FromSeconds(1)
                      End Function)

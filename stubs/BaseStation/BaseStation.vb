@@ -162,12 +162,12 @@ Module BaseStation
         Return CByte(crc)
     End Function
 
-    Private Sub Escape(ByVal ziel As List(Of Byte), ByVal b As Byte)
+    Private Sub Escape(ByVal frame As List(Of Byte), ByVal b As Byte)
         If b = SOH Or b = DLE Or b = EOT Then
-            ziel.Add(DLE)
-            ziel.Add(b Xor CByte(32))
+            frame.Add(DLE)
+            frame.Add(b Xor CByte(32))
         Else
-            ziel.Add(b)
+            frame.Add(b)
         End If
     End Sub
 
