@@ -3,7 +3,7 @@
 # under Xvfb, and each dialog is answered with its default button (Return) by xdotool.
 set -e
 cd "$(dirname "$0")"
-export MONO_IOMAP=all
+export MONO_IOMAP=all LC_CTYPE=de_DE.ISO-8859-1
 dotnet build Backend.sln -v q -nologo
 # The serial line: Mono's SerialPort opens the pty that socat links as /dev/ttyUSB0 through this shim.
 gcc -shared -fPIC -o stubs/serial/ptyshim.so stubs/serial/ptyshim.c -ldl

@@ -30,7 +30,7 @@ Public Class DBManagerTests
 
     <Fact>
     Public Sub SyncFetchesTablesAndLinkedFilesFromTheUpdateServer()
-        Global.LorroLia.My.MySettings.Default.UpdateServer = "127.0.0.1"
+        Global.LorroLia.My.MySettings.Default("UpdateServer") = "127.0.0.1"
         Dim ziel As String = Path.Combine(NeuerOrdner(), "sync")
         Directory.CreateDirectory(ziel)
         Using LocalServer.Http(UpdateServerOrdner())
@@ -47,10 +47,10 @@ Public Class DBManagerTests
 
     <Fact>
     Public Sub SavedTablesAreUploadedByFtp()
-        Global.LorroLia.My.MySettings.Default.UpdateServer = "127.0.0.1"
+        Global.LorroLia.My.MySettings.Default("UpdateServer") = "127.0.0.1"
         Dim quelle As String = NeuerOrdner()
         SchreibeTabellen(quelle, "1.0.0")
-        Global.LorroLia.My.MySettings.Default.ZIMOP_pfad = NeuerOrdner()
+        Global.LorroLia.My.MySettings.Default("ZIMOP_pfad") = NeuerOrdner()
         Dim ftpWurzel As String = NeuerOrdner()
         Directory.CreateDirectory(Path.Combine(ftpWurzel, "update"))
         Dim db As DBManager = DBManager.GetInstance

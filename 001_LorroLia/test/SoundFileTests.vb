@@ -31,7 +31,7 @@ Public Class SoundFileTests
             zpp(cv) = 0
         Next
         zpp.AnzahlSoundNamen = 1
-        zpp.SoundNamen = {New DatenHandlingSound.SoundNamen_s With {.index = 2, .name = "Glocke" & Chr(0)}}
+        zpp.SoundNamen = {New DatenHandlingSound.SoundNamen_s With {.index = 2, .name = "Glöckchen" & Chr(0)}}
         zpp.storeInArray({New FunctionSound With {.FunctionNum = 2, .soundCV1 = 11, .soundCV2 = 12, .soundCV3 = 13}})
         zpp.writeSoundFile(pfad)
 
@@ -43,7 +43,7 @@ Public Class SoundFileTests
         Assert.Equal(77, gelesen(256))
         Assert.Equal({11, 12, 13}, {gelesen(516), gelesen(517), gelesen(518)})
         Dim leer As Boolean
-        Assert.Equal("Glocke" & Chr(0), gelesen.getname(2, leer))
+        Assert.Equal("Glöckchen" & Chr(0), gelesen.getname(2, leer))
         Assert.False(leer)
         Assert.Equal(DatenHandlingSound.SoundKlasssen.Glocke, gelesen.SoundNamen(0).soundklasse)
         File.Delete(pfad)

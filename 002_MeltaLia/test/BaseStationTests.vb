@@ -132,7 +132,7 @@ Public Class BaseStationTests
     Public Sub LanguagesReachTheHandheld()
         Dim ordner As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
         Directory.CreateDirectory(ordner)
-        Dim zeilen As String() = {"Deutsch", "10 Start", "12 Einstellungen", "08 Lokomotive", "16 Fahrstrasse", "05 Zu lang"}
+        Dim zeilen As String() = {"Deutsch", "10 Start", "12 Einstellungen", "08 Zürich", "16 Fahrstrasse", "05 Zu lang"}
         Dim zip As String = Path.Combine(ordner, "sprache.zip")
         Using archiv As Compression.ZipArchive = Compression.ZipFile.Open(zip, Compression.ZipArchiveMode.Create)
             Using w As New StreamWriter(archiv.CreateEntry("deutsch.mxt").Open(), Text.Encoding.Default)
@@ -140,13 +140,13 @@ Public Class BaseStationTests
             End Using
         End Using
         ' Each line as SprachenLaden prepares it: its length byte, the text cut or padded with spaces
-        ' to that length less one, and a NUL.
+        ' to that length less one, and a NUL; ü goes out as the handheld's character &H81.
         Dim erwartet As New List(Of Byte)
         For Each z As String In zeilen.Skip(1)
             Dim laenge As Integer = CInt(z.Substring(0, 2))
             Dim text As String = z.Substring(3).PadRight(laenge - 1).Substring(0, laenge - 1)
             erwartet.Add(CByte(laenge))
-            erwartet.AddRange(System.Text.Encoding.ASCII.GetBytes(text))
+            erwartet.AddRange(text.Select(Function(ch) If(ch = "ü"c, CByte(&H81), CByte(AscW(ch)))))
             erwartet.Add(0)
         Next
         Using line As New StandInLine("--model 2 --sw 3.1 --can 12 " & Handhelds)
@@ -179,7 +179,7 @@ Public Class BaseStationTests
     Public Sub ConnectionDataAndSniffLogAreSaved()
         Directory.CreateDirectory(DataPool_c.getDataDir)
         File.Delete(DataPool_c.getDataDir & "\sniff.txt")
-        Global.MeltaLia.My.MySettings.Default.sniff = True
+        Global.MeltaLia.My.MySettings.Default("sniff") = True
         Try
             Using line As New StandInLine("--model 2 --sw 3.1 --can 12 " & Handhelds)
                 Dim c As New Controller
@@ -189,7 +189,7 @@ Public Class BaseStationTests
                 c.getBasis.ClosePort()
             End Using
         Finally
-            Global.MeltaLia.My.MySettings.Default.sniff = False
+            Global.MeltaLia.My.MySettings.Default("sniff") = False
         End Try
         Dim daten As XElement = XElement.Load(DataPool_c.getDataDir & "\ZIRC.xml").Element("Verbindungsdaten")
         Assert.Equal({StandInLine.Port, "38400", "2"}, {daten.@ComPort, daten.@ComSpeed, daten.@Handshake})

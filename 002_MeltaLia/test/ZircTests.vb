@@ -24,10 +24,9 @@ Public Class ZircTests
 
     <Fact>
     Public Sub ControllerSyncsTheDatabaseIntoFWDir()
-        Global.LorroLia.My.MySettings.Default.UpdateServer = "127.0.0.1"
+        Global.LorroLia.My.MySettings.Default("UpdateServer") = "127.0.0.1"
         Dim c As New Controller
-        Directory.CreateDirectory(DataPool_c.getFWDir)
-        File.Delete(Path.Combine(DataPool_c.getFWDir, "mx31_0531.zip"))
+        If Directory.Exists(DataPool_c.getFWDir) Then Directory.Delete(DataPool_c.getFWDir, True)
         Using LocalServer.Http(UpdateServerOrdner())
             Assert.True(c.DBabgleich())
             WarteAufAbgleich()

@@ -23,37 +23,28 @@ Namespace My
             End Get
         End Property
 
-        <Global.System.Configuration.UserScopedSettingAttribute(), _
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
          Global.System.Configuration.DefaultSettingValueAttribute("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=")> _
-        Public Property ZIMODBconnFirst() As String
+        Public ReadOnly Property ZIMODBconnFirst() As String
             Get
                 Return CType(Me("ZIMODBconnFirst"), String)
             End Get
-            Set(ByVal value As String)
-                Me("ZIMODBconnFirst") = value
-            End Set
         End Property
 
-        <Global.System.Configuration.UserScopedSettingAttribute(), _
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
          Global.System.Configuration.DefaultSettingValueAttribute("P:\Update")> _
-        Public Property ZIMOP_pfad() As String
+        Public ReadOnly Property ZIMOP_pfad() As String
             Get
                 Return CType(Me("ZIMOP_pfad"), String)
             End Get
-            Set(ByVal value As String)
-                Me("ZIMOP_pfad") = value
-            End Set
         End Property
 
-        <Global.System.Configuration.UserScopedSettingAttribute(), _
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
          Global.System.Configuration.DefaultSettingValueAttribute("www.vendor.example")> _
-        Public Property UpdateServer() As String
+        Public ReadOnly Property UpdateServer() As String
             Get
                 Return CType(Me("UpdateServer"), String)
             End Get
-            Set(ByVal value As String)
-                Me("UpdateServer") = value
-            End Set
         End Property
     End Class
 End Namespace

@@ -23,48 +23,36 @@ Namespace My
             End Get
         End Property
 
-        <Global.System.Configuration.UserScopedSettingAttribute(), _
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
          Global.System.Configuration.DefaultSettingValueAttribute("1")> _
-        Public Property VersionHnr() As Integer
+        Public ReadOnly Property VersionHnr() As Integer
             Get
                 Return CType(Me("VersionHnr"), Integer)
             End Get
-            Set(ByVal value As Integer)
-                Me("VersionHnr") = value
-            End Set
         End Property
 
-        <Global.System.Configuration.UserScopedSettingAttribute(), _
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
          Global.System.Configuration.DefaultSettingValueAttribute("0")> _
-        Public Property VersionNnr() As Integer
+        Public ReadOnly Property VersionNnr() As Integer
             Get
                 Return CType(Me("VersionNnr"), Integer)
             End Get
-            Set(ByVal value As Integer)
-                Me("VersionNnr") = value
-            End Set
         End Property
 
-        <Global.System.Configuration.UserScopedSettingAttribute(), _
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
          Global.System.Configuration.DefaultSettingValueAttribute("0")> _
-        Public Property VersionRev() As Integer
+        Public ReadOnly Property VersionRev() As Integer
             Get
                 Return CType(Me("VersionRev"), Integer)
             End Get
-            Set(ByVal value As Integer)
-                Me("VersionRev") = value
-            End Set
         End Property
 
-        <Global.System.Configuration.UserScopedSettingAttribute(), _
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
          Global.System.Configuration.DefaultSettingValueAttribute("False")> _
-        Public Property sniff() As Boolean
+        Public ReadOnly Property sniff() As Boolean
             Get
                 Return CType(Me("sniff"), Boolean)
             End Get
-            Set(ByVal value As Boolean)
-                Me("sniff") = value
-            End Set
         End Property
     End Class
 End Namespace
