@@ -761,16 +761,15 @@ Public Class DatenHandlingSound
                                 item.erklaerungD = reader.ReadString()
                             Case "E"
                                 item.erklaerungE = reader.ReadString()
-                                ' Sound_array_E(num) indexes by list position, so num must be
-                                ' below Sound_array_E.Count. The entry at that position is
-                                ' replaced.
-                                Sound_array_E(num) = New CV_c(wert, num)
+                                ' The entry holding CV num is replaced.
+                                Dim pos As Integer = Sound_array_E.IndexOf(getCV(num))
+                                Sound_array_E(pos) = New CV_c(wert, num)
 
                                 ' The CV_c was just created, so all its slots are still non and
                                 ' the item lands in the first one.
-                                For i = 0 To Sound_array_E(num).CvSet.Length - 1
-                                    If Sound_array_E(num).CvSet(i).cvset = CV_c.CVsets.non Then
-                                        Sound_array_E(num).CvSet(i) = item
+                                For i = 0 To Sound_array_E(pos).CvSet.Length - 1
+                                    If Sound_array_E(pos).CvSet(i).cvset = CV_c.CVsets.non Then
+                                        Sound_array_E(pos).CvSet(i) = item
                                         Exit For
                                     End If
                                 Next

@@ -294,6 +294,8 @@ Public Class ZSCImg
                 LüP = str.Replace(TagValue2, "")
             ElseIf str Like "Value3*" Then
                 Gewicht = str.Replace(TagValue3, "")
+            ElseIf str Like "ImageCRC=*" Then
+                CRC = str.Replace(TagCRC, "")
             ElseIf str Like "Info=*" Then
                 _InfoColl.Add(str.Replace(TagInfo, ""))
 

@@ -4,11 +4,11 @@ Imports Xunit
 Public Class CVSetTests
 
     ''' <summary>
-    ''' ReadCVsetfromFile indexes Sound_array_E by CV number, so the project holds CV n at index n.
+    ''' A project holds its CVs from CV 1 upward, as a sound file holds them: 1-40, 256, 257, 513-524.
     ''' </summary>
     Private Shared Function Projekt() As DatenHandlingSound
         Dim zpp As New DatenHandlingSound
-        For n As Integer = 0 To 10
+        For Each n As Integer In Enumerable.Range(1, 40).Concat({256, 257}).Concat(Enumerable.Range(513, 12))
             zpp(n) = 0
         Next
         Return zpp
@@ -19,23 +19,24 @@ Public Class CVSetTests
         Dim pfad As String = Path.GetTempFileName()
         Dim quelle As DatenHandlingSound = Projekt()
         quelle(3) = 30
-        quelle(5) = 50
+        quelle(520) = 50
         quelle(7) = 70
         quelle.getCV(3).CvSet(0) = New CV_c.cv_s With {.cvset = CV_c.CVsets.Motor, .cvmask = 15, .erklaerungD = "Anfahrzeit", .erklaerungE = "Acceleration"}
-        quelle.getCV(5).CvSet(2) = New CV_c.cv_s With {.cvset = CV_c.CVsets.Motor, .erklaerungD = "Vmax", .erklaerungE = "Top speed"}
+        quelle.getCV(520).CvSet(2) = New CV_c.cv_s With {.cvset = CV_c.CVsets.Motor, .erklaerungD = "Vmax", .erklaerungE = "Top speed"}
         quelle.getCV(7).CvSet(0) = New CV_c.cv_s With {.cvset = CV_c.CVsets.Licht}
         quelle.WriteCVsetToFile(CV_c.CVsets.Motor, pfad)
 
         Dim ziel As DatenHandlingSound = Projekt()
         ziel.ReadCVsetfromFile(pfad)
         Assert.Equal(30, ziel(3))
-        Assert.Equal(50, ziel(5))
+        Assert.Equal(50, ziel(520))
         Assert.Equal(0, ziel(7))
+        Assert.Equal(quelle.Sound_array_E.Select(Function(cv) cv.Number), ziel.Sound_array_E.Select(Function(cv) cv.Number))
         Dim slot As CV_c.cv_s = ziel.getCV(3).CvSet(0)
         Assert.Equal(CV_c.CVsets.Motor, slot.cvset)
         Assert.Equal(15, slot.cvmask)
         Assert.Equal("Anfahrzeit", slot.erklaerungD)
-        Assert.Equal("Top speed", ziel.getCV(5).CvSet(0).erklaerungE)
+        Assert.Equal("Top speed", ziel.getCV(520).CvSet(0).erklaerungE)
         File.Delete(pfad)
     End Sub
 

@@ -59,6 +59,8 @@ Public Class ProjectFolderTests
         Assert.Equal("C", kroko.Autor)
         Assert.Equal("6004", kroko.Id)
         Assert.Equal(1, kroko.SubID)
+        neu.Save()
+        Assert.Equal(2, File.ReadAllLines(Path.Combine(pfad, "image.zsc")).Count(Function(z) z.StartsWith("ImageCRC=")))
 
         Dim stick As String = pfad & "_stick"
         Directory.CreateDirectory(stick)
