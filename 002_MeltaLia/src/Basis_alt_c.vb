@@ -190,6 +190,7 @@ Public Class Basis_alt_c
     Public Sub New(ByVal forcePort_ As String, Optional ByVal forceHandshake_ As IO.Ports.Handshake = IO.Ports.Handshake.XOnXOff)
         Me.New(DeviceType.NON)
         forceport = forcePort_
+        handshaketoForce = forceHandshake_
         If forceHandshake_ = IO.Ports.Handshake.XOnXOff Then
             forceHandshake = False
         Else
@@ -737,7 +738,9 @@ error_:
     ''' </summary>
     Function ReadByte() As Byte
         AddtoRecived(1)
-        Return comPort.ReadByte()
+        Dim b As Byte = comPort.ReadByte()
+        DataPool_c.GetInstance.sniff({b}, DataPool_c.in_out_e.lesen)
+        Return b
     End Function
 
 
@@ -750,6 +753,7 @@ error_:
         Try
             x = comPort.ReadExisting()
             AddtoRecived(x.Length)
+            If x <> "" Then DataPool_c.GetInstance.sniff(comPort.Encoding.GetBytes(x), DataPool_c.in_out_e.lesen)
         Catch ex As Exception
 
         End Try

@@ -469,6 +469,7 @@ Public Class MX31x_MXFU_MX21_c
         ' The first line of the .mxt file is read and not used.
         Dim redline As String = sr.ReadLine
 
+        ReDim spr_arr(-1)
         Dim Zeilencounter As Integer = 0
         Dim tempsrt As String = ""
         Do
@@ -486,6 +487,7 @@ Public Class MX31x_MXFU_MX21_c
 
             Catch
 
+                sr.Close()
                 Return True
             End Try
 
@@ -533,14 +535,14 @@ Public Class MX31x_MXFU_MX21_c
                 End If
             Next
             Dim x As Integer = spr_arr.Length
-            ' New lines are appended after whatever spr_arr already holds; nothing here empties
-            ' it.
+            ' New lines are appended after the lines this load has already read.
             ReDim Preserve spr_arr(spr_arr.Length + bytearr.Length - 1)
             Array.Copy(bytearr, 0, spr_arr, x, bytearr.Length)
 
 
         Loop Until redline = Nothing 'Hier bin ich beim Testen deutlich schneller
 
+        sr.Close()
         Return True
 
     End Function

@@ -53,11 +53,15 @@ Public Class BaseStationTests
     Public Sub ForcedPortFindsTheBase()
         Using line As New StandInLine("--model 2 --sw 3.1 --can 12")
             Dim c As New Controller
-            Assert.True(Verbinde(c))
+            c.connectTOBasis(StandInLine.Port, IO.Ports.Handshake.RequestToSend)
+            Assert.True(Verbunden(c))
             Assert.Equal(Device_c.DeviceType.MX1EC, c.getBasis.getTyp)
             Assert.Equal({3S, 1S, 12S}, {c.getBasis.getSWHauptNr, c.getBasis.getSWNebenNr, c.getBasis.getCanNum})
+            DataPool_c.GetInstance.sichereDaten()
             c.getBasis.ClosePort()
         End Using
+        Dim daten As XElement = XElement.Load(DataPool_c.getDataDir & "\ZIRC.xml").Element("Verbindungsdaten")
+        Assert.Equal("2", daten.@Handshake)
     End Sub
 
     <Fact>
@@ -128,19 +132,18 @@ Public Class BaseStationTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub LanguagesReachTheHandheld()
-        Dim ordner As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
-        Directory.CreateDirectory(ordner)
-        Dim zeilen As String() = {"Deutsch", "10 Start", "12 Einstellungen", "08 Zürich", "16 Fahrstrasse", "05 Zu lang"}
-        Dim zip As String = Path.Combine(ordner, "sprache.zip")
+    ''' <summary>
+    ''' Writes the language zip and gives each line as SprachenLaden prepares it: its length byte, the
+    ''' text cut or padded with spaces to that length less one, and a NUL; ü goes out as the
+    ''' handheld's character &amp;H81.
+    ''' </summary>
+    Private Shared Function Sprache(ByVal zip As String, ByVal zeilen As String()) As List(Of Byte)
+        File.Delete(zip)
         Using archiv As Compression.ZipArchive = Compression.ZipFile.Open(zip, Compression.ZipArchiveMode.Create)
-            Using w As New StreamWriter(archiv.CreateEntry("deutsch.mxt").Open(), Text.Encoding.Default)
+            Using w As New StreamWriter(archiv.CreateEntry("sprache.mxt").Open(), Text.Encoding.Default)
                 w.Write(String.Join(vbCrLf, zeilen) & vbCrLf)
             End Using
         End Using
-        ' Each line as SprachenLaden prepares it: its length byte, the text cut or padded with spaces
-        ' to that length less one, and a NUL; ü goes out as the handheld's character &H81.
         Dim erwartet As New List(Of Byte)
         For Each z As String In zeilen.Skip(1)
             Dim laenge As Integer = CInt(z.Substring(0, 2))
@@ -149,15 +152,28 @@ Public Class BaseStationTests
             erwartet.AddRange(text.Select(Function(ch) If(ch = "ü"c, CByte(&H81), CByte(AscW(ch)))))
             erwartet.Add(0)
         Next
+        Return erwartet
+    End Function
+
+    <Fact>
+    Public Sub LanguagesReachTheHandheld()
+        Dim ordner As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+        Directory.CreateDirectory(ordner)
+        Dim zip As String = Path.Combine(ordner, "sprache.zip")
         Using line As New StandInLine("--model 2 --sw 3.1 --can 12 " & Handhelds)
             Dim c As New Controller
             Assert.True(Verbinde(c))
             Suche(c)
-            c.ladeSprachen(zip, 3, 1)
-            Assert.True(StandInLine.Warte(60, Function() c.CurrentAction = Controller.State_e.FahrpulteSucheAbgeschlossen))
-            Dim empfangen As Byte() = line.Empfangen("handheld-3.bin")
-            Assert.Equal(erwartet, empfangen.Take(erwartet.Count))
-            Assert.True(empfangen.Length - erwartet.Count < 8 AndAlso empfangen.Skip(erwartet.Count).All(Function(b) b = 0))
+            ' Two loads one after the other on one handheld, from the same zip path: each text arrives alone.
+            For Each zeilen As String() In {({"Deutsch", "10 Start", "12 Einstellungen", "08 Zürich", "16 Fahrstrasse", "05 Zu lang"}),
+                                            ({"Francais", "10 Demarrer", "14 Parametres"})}
+                Dim erwartet As List(Of Byte) = Sprache(zip, zeilen)
+                c.ladeSprachen(zip, 3, 1)
+                Assert.True(StandInLine.Warte(60, Function() c.CurrentAction = Controller.State_e.FahrpulteSucheAbgeschlossen))
+                Dim empfangen As Byte() = line.Empfangen("handheld-3.bin")
+                Assert.Equal(erwartet, empfangen.Take(erwartet.Count))
+                Assert.True(empfangen.Length - erwartet.Count < 8 AndAlso empfangen.Skip(erwartet.Count).All(Function(b) b = 0))
+            Next
             c.getBasis.ClosePort()
         End Using
     End Sub
@@ -177,6 +193,7 @@ Public Class BaseStationTests
 
     <Fact>
     Public Sub ConnectionDataAndSniffLogAreSaved()
+        Dim pool As DataPool_c = DataPool_c.GetInstance ' getDataDir needs an instance
         Directory.CreateDirectory(DataPool_c.getDataDir)
         File.Delete(DataPool_c.getDataDir & "\sniff.txt")
         Global.MeltaLia.My.MySettings.Default("sniff") = True
@@ -196,6 +213,9 @@ Public Class BaseStationTests
         Dim log As String = File.ReadAllText(DataPool_c.getDataDir & "\sniff.txt")
         Assert.Contains("Write 01 01 ", log)
         Assert.Contains("Read  01 01 ", log)
+        ' Bytes read one at a time stand on lines of their own: the identification's reply.
+        Dim einzeln As String = String.Concat(log.Split({vbCrLf, vbLf}, StringSplitOptions.None).Where(Function(z) z.Length = 9 AndAlso z.StartsWith("Read  ")).Select(Function(z) z.Substring(6)))
+        Assert.Contains("01 01 80 00 00 B0 17 ", einzeln)
     End Sub
 
 End Class
