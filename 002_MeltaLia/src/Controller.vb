@@ -427,6 +427,7 @@ Public Class Controller
         Me._momCanAdr = 0
         Me._momAktivität = State_e.updateDecoder
         Me.basis.UpdateFile = FW_File
+        Me.bwDecoderUpdate = New System.ComponentModel.BackgroundWorker
         AddHandler bwDecoderUpdate.DoWork, AddressOf basis.Update
         Me.bwDecoderUpdate.RunWorkerAsync()
         Me.setSomethingChanged()

@@ -19,7 +19,19 @@ Public Class DecoderTests
 
     Private Shared Function Gefunden(ByVal c As Controller) As Boolean
         c.SucheDecoder()
-        StandInLine.Warte(60, Function() c.CurrentAction = Controller.State_e.DecoderGefundnen OrElse c.CurrentAction = Controller.State_e.DecupGefunden)
+        Return WiederGefunden(c)
+    End Function
+
+    ''' <summary>
+    ''' Waits until a search, asked for or started by an update, has ended: the decoder's report sets
+    ''' DecoderGefundnen before the search's worker is done, so the state must hold for a second.
+    ''' </summary>
+    Private Shared Function WiederGefunden(ByVal c As Controller) As Boolean
+        Dim seit As Date = Date.Now
+        StandInLine.Warte(60, Function()
+                                  If c.CurrentAction <> Controller.State_e.DecoderGefundnen AndAlso c.CurrentAction <> Controller.State_e.DecupGefunden Then seit = Date.Now
+                                  Return Date.Now - seit > TimeSpan.FromSeconds(1)
+                              End Function)
         Return c.CurrentAction = Controller.State_e.DecoderGefundnen
     End Function
 
@@ -123,9 +135,12 @@ Public Class DecoderTests
             Verbinde(c, Device_c.DeviceType.MX31ZLBasis)
             Assert.True(Gefunden(c))
             c.updateDecoder(datei)
-            Assert.True(StandInLine.Warte(60, Function() line.Empfangen("firmware.bin").Length >= 128))
-            Assert.True(StandInLine.Warte(60, Function() c.CurrentAction = Controller.State_e.DecoderGefundnen))
+            Assert.True(WiederGefunden(c))
             Assert.Equal(Blockdaten(201, 4), line.Empfangen("firmware.bin"))
+            ' A second update on the same Controller sends the block once more, and once only.
+            c.updateDecoder(datei)
+            Assert.True(WiederGefunden(c))
+            Assert.Equal(Blockdaten(201, 4).Concat(Blockdaten(201, 4)), line.Empfangen("firmware.bin"))
             c.getBasis.ClosePort()
         End Using
     End Sub
