@@ -19,11 +19,7 @@ Public Class BaseStationTests
     ''' <summary>Runs the four handheld searches and waits until the last one is done.</summary>
     Private Shared Sub Suche(ByVal c As Controller)
         c.sucheFahrpult(True, True, True, True)
-        Dim ruhig As Date = Date.Now
-        StandInLine.Warte(30, Function()
-                                      If c.CurrentAction <> Controller.State_e.FahrpulteSucheAbgeschlossen Then ruhig = Date.Now
-                                      Return Date.Now - ruhig > TimeSpan.FromSeconds(1)
-                                  End Function)
+        StandInLine.WarteRuhig(30, Function() c.CurrentAction = Controller.State_e.FahrpulteSucheAbgeschlossen)
     End Sub
 
     ''' <summary>The data bytes of FirmwareFiles.HexText(zeilen), in order.</summary>

@@ -27,11 +27,7 @@ Public Class DecoderTests
     ''' DecoderGefundnen before the search's worker is done, so the state must hold for a second.
     ''' </summary>
     Private Shared Function WiederGefunden(ByVal c As Controller) As Boolean
-        Dim seit As Date = Date.Now
-        StandInLine.Warte(60, Function()
-                                  If c.CurrentAction <> Controller.State_e.DecoderGefundnen AndAlso c.CurrentAction <> Controller.State_e.DecupGefunden Then seit = Date.Now
-                                  Return Date.Now - seit > TimeSpan.FromSeconds(1)
-                              End Function)
+        StandInLine.WarteRuhig(60, Function() c.CurrentAction = Controller.State_e.DecoderGefundnen OrElse c.CurrentAction = Controller.State_e.DecupGefunden)
         Return c.CurrentAction = Controller.State_e.DecoderGefundnen
     End Function
 

@@ -41,6 +41,15 @@ Public Class StandInLine
         Return fertig()
     End Function
 
+    ''' <summary>Waits until bedingung has held for a second on end, or the time is up.</summary>
+    Public Shared Function WarteRuhig(ByVal sekunden As Integer, ByVal bedingung As Func(Of Boolean)) As Boolean
+        Dim seit As Date = Date.Now
+        Return Warte(sekunden, Function()
+                                   If Not bedingung() Then seit = Date.Now
+                                   Return Date.Now - seit > TimeSpan.FromSeconds(1)
+                               End Function)
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Process.Start("kill", "-TERM " & socat.Id).WaitForExit()
         socat.WaitForExit(5000)
