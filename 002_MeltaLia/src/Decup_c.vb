@@ -503,7 +503,7 @@ Public Class Decup_c
             Loop Until comPort.BytesToWrite <= 0
             Threading.Thread.Sleep(1)
         Next
-        For RXbyte As Integer = 1 To typ_coll.Count - 1
+        For RXbyte As Integer = 1 To typ_coll.Count
             startbyte = typ_coll.Item(RXbyte)
             comPort.DiscardInBuffer()
             RXflag = False
@@ -1929,7 +1929,7 @@ aus:
     ''' the CVs read so far.
     ''' </summary>
     Public Overrides Function read_all_CV(ByRef decoder As Decoder_c) As Boolean
-        decoder.zpp.Sound_array_E.Clear()
+        decoder.zpp = New LorroLia.DatenHandlingSound
 
         ''ReadCV
         Dim Wert As Integer

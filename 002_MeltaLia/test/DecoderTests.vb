@@ -110,6 +110,27 @@ Public Class DecoderTests
     End Sub
 
     <Fact>
+    Public Sub SearchByStartByteTriesEveryProduct()
+        Dim ordner As String = NeuerOrdner()
+        SchreibeTabellen(ordner)
+        Dim produkte As New ZIMOSWDBDataSet.ProduktTypDataTable
+        produkte.ReadXml(Path.Combine(ordner, "ProduktTyp.xml"))
+        For Each id As Integer In {202, 207, 212}
+            produkte.Rows.Add(id, 4, 0, 0, "MX" & id)
+        Next
+        produkte.WriteXml(Path.Combine(ordner, "ProduktTyp.xml"))
+        DBManager.GetInstance.readDataFromXML(ordner)
+        ' CV8 does not read 145, so the decoder is looked for by its start byte, the last kind-4 ID.
+        Using line As StandInLine = Programmer("decup", "--type 212 --cv 8=0")
+            Dim c As New Controller
+            Verbinde(c, Device_c.DeviceType.MXDecup)
+            Assert.True(Gefunden(c))
+            Assert.Equal("MX632", c.getDecoder.getTypInText)
+            c.getBasis.ClosePort()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SearchWithoutDecoderGoesBackToTheProgrammer()
         Using line As StandInLine = Programmer("zl", "")
             Dim c As New Controller
@@ -187,6 +208,8 @@ Public Class DecoderTests
             Dim c As New Controller
             Verbinde(c, Device_c.DeviceType.MXDecup)
             Assert.True(Gefunden(c))
+            ' A file written before must not leave its CV count in the decoder's project.
+            c.writeDecoderCVToZPP(Path.GetTempFileName())
             c.ReadCVs(datei)
             Assert.True(StandInLine.Warte(120, Function() File.Exists(datei) AndAlso c.CurrentAction = Controller.State_e.DecoderGefundnen))
             Dim ee As Byte() = line.Empfangen("ee.bin")
