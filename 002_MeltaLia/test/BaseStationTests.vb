@@ -53,6 +53,7 @@ Public Class BaseStationTests
             Assert.True(Verbunden(c))
             Assert.Equal(Device_c.DeviceType.MX1EC, c.getBasis.getTyp)
             Assert.Equal({3S, 1S, 12S}, {c.getBasis.getSWHauptNr, c.getBasis.getSWNebenNr, c.getBasis.getCanNum})
+            Directory.CreateDirectory(DataPool_c.getDataDir)
             DataPool_c.GetInstance.sichereDaten()
             c.getBasis.ClosePort()
         End Using
