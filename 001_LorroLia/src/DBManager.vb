@@ -5,7 +5,7 @@ Public Class DBManager
     Private Beschreibung As New ZIMOSWDBDataSet.BeschreibungDataTable
     Private ProduktTyp As New ZIMOSWDBDataSet.ProduktTypDataTable
 
-    Dim myOleDbConnection As OleDbConnection
+    Dim myOleDbConnection As New OleDbConnection
     Dim cct As String = ControlChars.Tab
 
     '##############################################
@@ -25,7 +25,6 @@ Public Class DBManager
     Public WriteOnly Property connectString As String
         Set(ByVal Value As String)
 
-            Me.myOleDbConnection = New OleDbConnection
             Me.myOleDbConnection.ConnectionString = My.Settings.ZIMODBconnFirst & Value
             Try
                 Me.myOleDbConnection.Open()

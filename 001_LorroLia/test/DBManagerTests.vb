@@ -65,4 +65,33 @@ Public Class DBManagerTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub AccessAdministrationRunsOnTheSqliteStandIn()
+        Dim ordner As String = NeuerOrdner()
+        Dim datei As String = Path.Combine(ordner, "ZIMOSWDB.mdb")
+        File.WriteAllText(Path.Combine(ordner, "produkte.csv"), "1,2,0,0,MX31" & vbLf & "2,9,0,0,ZIRC" & vbLf)
+        Using sqlite As Process = Process.Start(New ProcessStartInfo("/usr/bin/sqlite3", """" & datei & """") With {.UseShellExecute = False, .RedirectStandardInput = True, .WorkingDirectory = ordner})
+            sqlite.StandardInput.WriteLine(File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ZIMOSWDB.sql")))
+            sqlite.StandardInput.WriteLine(".import --csv produkte.csv ProduktTyp")
+            sqlite.StandardInput.Close()
+            sqlite.WaitForExit()
+        End Using
+        Dim db As DBManager = DBManager.GetInstance
+        db.connectString = datei
+
+        Dim id As Integer = db.insertBeschreibung("Lok's Menü", "Loco's menu", "V5", "V5")
+        Assert.Equal("Lok's Menü", db.getBeschreibung(id))
+        db.insertSW("VALUES (1, 5, 30, 0, '5.30', True, 'mx31_0530.zip', " & id & ", '2021-01-01', 'a')")
+        db.insertSW("1", "5", "31", "2", "5.31.2", True, "mx31_0531.zip", id.ToString, "'2020-01-01'", "b")
+        Assert.Equal(30, db.getNewestSW("MX31").Nnr)
+        Assert.Equal({"MX31", "ZIRC"}, db.getAllProduktNames())
+
+        Global.LorroLia.My.MySettings.Default("ZIMOP_pfad") = NeuerOrdner()
+        db.writeXML_on_P_Laufwerk()
+        db.readDataFromXML(Global.LorroLia.My.MySettings.Default.ZIMOP_pfad)
+        Assert.Equal("5.30", db.getNewestSW("MX31").Vtxt)
+        Assert.Equal("5.31.2", db.getSWDatafromName("MX31", 5, 31, 2).Vtxt)
+        Assert.Equal("Loco's menu", db.getBeschreibung(id, True))
+    End Sub
+
 End Class
