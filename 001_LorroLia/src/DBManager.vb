@@ -76,9 +76,12 @@ Public Class DBManager
         Dim myDataSet As New DataSet
         Dim myTableName As String = " (ProduktID, Hnr, Nnr, Rev, Vtxt, stable, FileLink, BeschreibungsID, Datum, InternVersion) "
         myOleDbCommand.CommandText = "INSERT INTO SWVersion" & myTableName & _
-                                    "VALUES (" & ProduktID & "," & Hnr & "," & Nnr & "," & Rev & ",'" & Vtxt & "'," & _
-                                    stable.ToString & ",'" & FileLink & "'," & _
-                                    BeschreibungsID & "," & Datum & ",'" & InternVersion & "');"
+                                    "VALUES (" & ProduktID & "," & Hnr & "," & Nnr & "," & Rev & ",?," & _
+                                    stable.ToString & ",?," & _
+                                    BeschreibungsID & "," & Datum & ",?);"
+        myOleDbCommand.Parameters.AddWithValue("Vtxt", Vtxt)
+        myOleDbCommand.Parameters.AddWithValue("FileLink", FileLink)
+        myOleDbCommand.Parameters.AddWithValue("InternVersion", InternVersion)
         myOleDbSelectCommand.SelectCommand = myOleDbCommand
         myOleDbCommand.ExecuteNonQuery()
         Me.readAccess()
@@ -384,6 +387,7 @@ Public Class DBManager
         End If
     End Sub
     Private Sub startreadfromxml() Handles bwXML.RunWorkerCompleted
+        If DBState_ = DBAnzeigeState.Fail Then Exit Sub
         Me.readDataFromXML(Downloadpath)
         downloadSW()
     End Sub
@@ -440,8 +444,9 @@ Public Class DBManager
         Dim fullPath As String = System.IO.Path.GetFullPath(localFile)
         Return fullPath.StartsWith(baseFolder, StringComparison.OrdinalIgnoreCase)
     End Function
-    Private Sub DownloadFertig() Handles bwSW.RunWorkerCompleted
+    Private Sub DownloadFertig(ByVal sender As Object, ByVal e As ComponentModel.RunWorkerCompletedEventArgs) Handles bwSW.RunWorkerCompleted
         Me.DBState_ = DBAnzeigeState.Finish
+        If e.Error IsNot Nothing Then Me.DBState_ = DBAnzeigeState.Fail
     End Sub
 
 End Class

@@ -432,12 +432,12 @@ Public Class DatenHandlingSound
 
     Public Sub writeSoundFile(ByVal pfad As String)
 
-        ' Only a zero pointer or count is replaced: zeigerE gets &H80 and AnzahlE gets the list
-        ' size.
+        ' Only a zero pointer is replaced, by &H80. AnzahlE always gets the list size, since every
+        ' entry of the list is written.
         If zeigerE = 0 Then
             zeigerE = &H80
         End If
-        If AnzahlE = 0 Then
+        If AnzahlE <> Sound_array_E.Count Then
             AnzahlE = Sound_array_E.Count
         End If
 
@@ -510,12 +510,12 @@ Public Class DatenHandlingSound
                 writer.Write(y)
                 writer.Write(y)
                 writer.Write(y)
-                ' Convert.ToByte throws for names over 255 characters. Both the length byte and
-                ' the bytes written leave out the last character, which matches the trailing zero
-                ' added on reading.
-                laenge = Convert.ToByte(SoundNamen(x).name.Length) - 1
-                writer.Write(laenge)
+                ' Convert.ToByte throws for names over 255 bytes. Both the length byte and the
+                ' bytes written leave out the last byte, which matches the trailing zero added on
+                ' reading.
                 arrNamen = StrToByteArray(SoundNamen(x).name)
+                laenge = Convert.ToByte(arrNamen.Length) - 1
+                writer.Write(laenge)
                 writer.Write(arrNamen, 0, arrNamen.Length - 1)
             Next
         End If
@@ -761,12 +761,12 @@ Public Class DatenHandlingSound
                                 item.erklaerungD = reader.ReadString()
                             Case "E"
                                 item.erklaerungE = reader.ReadString()
-                                ' The entry holding CV num is replaced.
+                                ' CV num takes the value and keeps its other slots; a CV not in the
+                                ' list is appended.
+                                Me(num) = wert
                                 Dim pos As Integer = Sound_array_E.IndexOf(getCV(num))
-                                Sound_array_E(pos) = New CV_c(wert, num)
 
-                                ' The CV_c was just created, so all its slots are still non and
-                                ' the item lands in the first one.
+                                ' The item lands in the first free slot.
                                 For i = 0 To Sound_array_E(pos).CvSet.Length - 1
                                     If Sound_array_E(pos).CvSet(i).cvset = CV_c.CVsets.non Then
                                         Sound_array_E(pos).CvSet(i) = item

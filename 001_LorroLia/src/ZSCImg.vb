@@ -238,6 +238,8 @@ Public Class ZSCImg
                     _SubId = 6
                 End If
                 mypos = Id.IndexOf(".")
+                ' An Id without a suffix stays whole and keeps its SubId.
+                If mypos < 0 Then mypos = Id.Length
 
                 ' If the suffix is not numeric, the conversion failure is swallowed and SubId
                 ' keeps its earlier value.
@@ -336,6 +338,10 @@ Public Class ZSCImg
 
 
             .WriteLine(TagGauge & Gauge)
+            ' The values keep their "=", so they are written straight after their tags.
+            If VMAX <> "" Then .WriteLine(TagValue1 & VMAX)
+            If LüP <> "" Then .WriteLine(TagValue2 & LüP)
+            If Gewicht <> "" Then .WriteLine(TagValue3 & Gewicht)
             .WriteLine(TagCRC & CRC)
             ' Only the file name is written; any directory part of File is dropped.
             .WriteLine(TagFile & System.IO.Path.GetFileName(File))
@@ -375,9 +381,9 @@ Public Class ZSCImg
     End Sub
 
     Public Sub calcImgType(ByVal PicPath As String)
-        If System.IO.File.Exists(PicPath) Then
+        If System.IO.File.Exists(PicPath & "\" & File) Then
 
-            Dim ptemp As System.Drawing.Image = System.Drawing.Image.FromFile(PicPath & "\" & File)
+            Dim ptemp As System.Drawing.Image = System.Drawing.Image.FromFile(System.IO.Path.Combine(PicPath, File))
             ' The order matters. An image under 135x135 is always Tacho, even if it is also under
             ' 160x60. Sizes from 135 up to 160x60 keep their current type, and images of 290 wide
             ' or 100 high or larger also keep it.
@@ -389,6 +395,7 @@ Public Class ZSCImg
             ElseIf ptemp.Width < 290 And ptemp.Height < 100 Then
                 _ImgType = eImgType.Loco
             End If
+            ptemp.Dispose()
         End If
     End Sub
 

@@ -45,6 +45,8 @@ Public Class ZSCImgDB
             Return _currendPic
         End Get
         Set(ByVal Value As ZSCImg)
+            _currendPic = Value
+            Lastpic = Value
             For Each act As ZSCImg In Piclist
                 If act.Name = _currendPic.Name Then
                     Piclist.Remove(act)
@@ -348,9 +350,11 @@ Public Class ZSCImgDB
 
         ' The small picture must be exactly 150x50, with no tolerance.
         If bm.Height = 50 And bm.Width = 150 Then
+            bm.Dispose()
             Return True
         Else
             MsgBox("Das kleine Bild hat nicht das erforderliche Format 150x50 sondern " & bm.Width.ToString & "x" & bm.Height.ToString & "!", MsgBoxStyle.Critical)
+            bm.Dispose()
             Return False
         End If
     End Function
@@ -360,9 +364,11 @@ Public Class ZSCImgDB
 
         ' Allows up to 5 pixels less than 279x93: width 274 to 279, height 88 to 93.
         If bm.Height <= 93 And bm.Height >= 88 And bm.Width <= 279 And bm.Width >= 274 Then
+            bm.Dispose()
             Return True
         Else
             MsgBox("Das große Bild hat nicht das erforderliche Format 279x93 sondern " & bm.Width.ToString & "x" & bm.Height.ToString & "!", MsgBoxStyle.Critical)
+            bm.Dispose()
             Return False
         End If
     End Function

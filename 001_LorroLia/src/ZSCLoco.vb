@@ -312,10 +312,8 @@ Public Class ZSCLoco
                 ElseIf line Like "FxMax=*" Then
                     Fxmax = Convert.ToInt32(line.Replace("FxMax=", ""))
                 ElseIf line = "[Fx]" Then
-                    ' Counts [Fx] blocks, not their numbers. This count drives the FxMax guess
-                    ' below.
-                    fxcounter += 1
-                    readFX(reader)
+                    ' Keeps the highest function number read. It drives the FxMax guess below.
+                    fxcounter = Math.Max(fxcounter, readFX(reader))
                 ElseIf line = "[Tacho]" Then
                     readTacho(reader)
                 ElseIf line = "[Decoder]" Then
@@ -327,8 +325,8 @@ Public Class ZSCLoco
 
             End Try
         Loop While line IsNot Nothing AndAlso line <> "[/Loco]"
-        ' Only used when the file has no FxMax or gives 0. For DCC, 5 blocks give 8 and 27 give
-        ' 28. With 28 or more blocks no case matches, so Fxmax stays 0.
+        ' Only used when the file has no FxMax or gives 0. For DCC, the highest function F5 gives
+        ' 8, F15 gives 20, and F27 or higher gives 28.
         If Fxmax = 0 Then
             If (_TSE = TSE_e.DCC_14) Or (_TSE = TSE_e.DCC_28) Or (_TSE = TSE_e.DCC_128) Then
                 Select Case fxcounter
@@ -340,7 +338,7 @@ Public Class ZSCLoco
                         Fxmax = 12
                     Case Is < 20
                         Fxmax = 20
-                    Case Is < 28
+                    Case Else
                         Fxmax = 28
                 End Select
             ElseIf _TSE = TSE_e.MM1_14 Then
@@ -357,7 +355,7 @@ Public Class ZSCLoco
     ''' The reader is shared with the constructor, so after "[/Fx]" the caller continues from the
     ''' next line.
     ''' </summary>
-    Private Sub readFX(ByRef reader As IO.TextReader)
+    Private Function readFX(ByRef reader As IO.TextReader) As Integer
         Dim Line As String = ""
         Dim tmpFX As New FX_s
         ' A block without Num keeps 99, which is outside 0..31. The final assignment then throws,
@@ -388,7 +386,8 @@ Public Class ZSCLoco
             End Try
         Loop While Line IsNot Nothing AndAlso Line <> "[/Fx]"
         _FX(fxnummer) = tmpFX
-    End Sub
+        Return fxnummer
+    End Function
 
     Private Sub readTacho(ByRef reader As IO.TextReader)
         Dim line As String = ""
@@ -481,6 +480,7 @@ Public Class ZSCLoco
                 .WriteLine("Num=" & nummer.ToString)
                 .WriteLine("Mode=" & fx.Mode.ToString)
                 .WriteLine("Image=" & fx.Imag.ToString)
+                If fx.Kommentar <> "" Then .WriteLine("//" & fx.Kommentar)
                 .WriteLine("[/Fx]")
             End If
         End With

@@ -257,8 +257,10 @@ Public Class ZSCLocoDB
                 ' Accepted size is 274 to 279 wide and 88 to 93 high; a rejected image changes
                 ' nothing.
                 If img.Height <= 93 And img.Height >= 88 And img.Width <= 279 And img.Width >= 274 Then
+                    img.Dispose()
 
                 Else
+                    img.Dispose()
                     MsgBox("Dieses Bild hat nicht die empfohlene Größe (88-93/274-279)!")
                     Return
                 End If
@@ -281,8 +283,10 @@ Public Class ZSCLocoDB
                 img = Image.FromFile(imagepath)
                 ' Accepted size is 115 to 135 wide and 15 to 135 high.
                 If img.Height <= 135 And img.Height >= 15 And img.Width <= 135 And img.Width >= 115 Then
+                    img.Dispose()
 
                 Else
+                    img.Dispose()
                     MsgBox("Dieses Bild hat nicht die empfohlene Größe (128x128 oder 128x18)!")
                     Exit For
                 End If
@@ -306,8 +310,10 @@ Public Class ZSCLocoDB
                 img = Image.FromFile(imagepath)
                 ' Accepted size is 25 to 55 wide and 13 to 35 high.
                 If img.Height <= 35 And img.Height >= 13 And img.Width <= 55 And img.Width >= 25 Then
+                    img.Dispose()
 
                 Else
+                    img.Dispose()
                     MsgBox("Dieses Bild hat nicht die empfohlene Größe (50x30 oder 30x18)!")
                     Return
                 End If

@@ -24,19 +24,26 @@ Public Class CVSetTests
         quelle.getCV(3).CvSet(0) = New CV_c.cv_s With {.cvset = CV_c.CVsets.Motor, .cvmask = 15, .erklaerungD = "Anfahrzeit", .erklaerungE = "Acceleration"}
         quelle.getCV(520).CvSet(2) = New CV_c.cv_s With {.cvset = CV_c.CVsets.Motor, .erklaerungD = "Vmax", .erklaerungE = "Top speed"}
         quelle.getCV(7).CvSet(0) = New CV_c.cv_s With {.cvset = CV_c.CVsets.Licht}
+        ' A CV that the project to read into does not hold.
+        quelle(600) = 60
+        quelle.getCV(600).CvSet(0) = New CV_c.cv_s With {.cvset = CV_c.CVsets.Motor}
         quelle.WriteCVsetToFile(CV_c.CVsets.Motor, pfad)
 
         Dim ziel As DatenHandlingSound = Projekt()
+        ziel.getCV(520).CvSet(0) = New CV_c.cv_s With {.cvset = CV_c.CVsets.Licht}
         ziel.ReadCVsetfromFile(pfad)
         Assert.Equal(30, ziel(3))
         Assert.Equal(50, ziel(520))
         Assert.Equal(0, ziel(7))
+        Assert.Equal(60, ziel(600))
         Assert.Equal(quelle.Sound_array_E.Select(Function(cv) cv.Number), ziel.Sound_array_E.Select(Function(cv) cv.Number))
         Dim slot As CV_c.cv_s = ziel.getCV(3).CvSet(0)
         Assert.Equal(CV_c.CVsets.Motor, slot.cvset)
         Assert.Equal(15, slot.cvmask)
         Assert.Equal("Anfahrzeit", slot.erklaerungD)
-        Assert.Equal("Top speed", ziel.getCV(520).CvSet(0).erklaerungE)
+        ' A slot the CV held before stays, and the set takes the next free one.
+        Assert.Equal(CV_c.CVsets.Licht, ziel.getCV(520).CvSet(0).cvset)
+        Assert.Equal("Top speed", ziel.getCV(520).CvSet(1).erklaerungE)
         File.Delete(pfad)
     End Sub
 

@@ -43,6 +43,17 @@ Public Class DBManagerTests
         Assert.True(File.Exists(Path.Combine(ziel, "zirc_setup_0.exe")))
         Assert.False(File.Exists(Path.Combine(ziel, "..", "ausserhalb.bin")))
         Assert.Equal(5, DBManager.GetInstance.getNewestSW("MX31").Hnr)
+
+        ' A linked file the server lacks, then tables it lacks (the last sync's stay): each sync fails.
+        Dim ohneDatei As String = UpdateServerOrdner()
+        File.Delete(Path.Combine(ohneDatei, "update", "zirc_setup_0.exe"))
+        For Each server As String() In {({ohneDatei, Path.Combine(NeuerOrdner(), "sync")}), ({NeuerOrdner(), ziel})}
+            Using LocalServer.Http(server(0))
+                DBManager.GetInstance.DBAbgleich(server(1))
+                WarteAufAbgleich()
+            End Using
+            Assert.Equal(DBManager.DBAnzeigeState.Fail, DBManager.getDBState)
+        Next
     End Sub
 
     <Fact>
@@ -82,7 +93,7 @@ Public Class DBManagerTests
         Dim id As Integer = db.insertBeschreibung("Lok's Menü", "Loco's menu", "V5", "V5")
         Assert.Equal("Lok's Menü", db.getBeschreibung(id))
         db.insertSW("VALUES (1, 5, 30, 0, '5.30', True, 'mx31_0530.zip', " & id & ", '2021-01-01', 'a')")
-        db.insertSW("1", "5", "31", "2", "5.31.2", True, "mx31_0531.zip", id.ToString, "'2020-01-01'", "b")
+        db.insertSW("1", "5", "31", "2", "5.31.2 'beta'", True, "mx31_0531.zip", id.ToString, "'2020-01-01'", "b's")
         Assert.Equal(30, db.getNewestSW("MX31").Nnr)
         Assert.Equal({"MX31", "ZIRC"}, db.getAllProduktNames())
 
@@ -90,7 +101,8 @@ Public Class DBManagerTests
         db.writeXML_on_P_Laufwerk()
         db.readDataFromXML(Global.LorroLia.My.MySettings.Default.ZIMOP_pfad)
         Assert.Equal("5.30", db.getNewestSW("MX31").Vtxt)
-        Assert.Equal("5.31.2", db.getSWDatafromName("MX31", 5, 31, 2).Vtxt)
+        Assert.Equal("5.31.2 'beta'", db.getSWDatafromName("MX31", 5, 31, 2).Vtxt)
+        Assert.Equal("b's", db.getSWDatafromName("MX31", 5, 31, 2).InternVersion)
         Assert.Equal("Loco's menu", db.getBeschreibung(id, True))
     End Sub
 

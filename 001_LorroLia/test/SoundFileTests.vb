@@ -46,6 +46,14 @@ Public Class SoundFileTests
         Assert.Equal("Glöckchen" & Chr(0), gelesen.getname(2, leer))
         Assert.False(leer)
         Assert.Equal(DatenHandlingSound.SoundKlasssen.Glocke, gelesen.SoundNamen(0).soundklasse)
+
+        ' A CV set that the file did not hold is written and counted.
+        gelesen(600) = 5
+        gelesen.writeSoundFile(pfad)
+        Dim erneut As New DatenHandlingSound
+        Assert.True(erneut.readSoundFile(pfad))
+        Assert.Equal(6, erneut.AnzahlE)
+        Assert.Equal(5, erneut(600))
         File.Delete(pfad)
     End Sub
 

@@ -1,8 +1,9 @@
 ' Stand-in for the Jet/OleDb provider of the Access database, compiled into LorroLia where the build
 ' is not on Windows: Mono has no OleDb (New OleDbConnection throws), and no machine here has Jet.
-' These three classes hold only the members DBManager calls and hand its SQL on to SQLite through
-' Mono.Data.Sqlite; the database file is made from stubs/LorroLia/ZIMOSWDB.sql. Declared in the
-' part's own source, they are taken before System.Data's classes of the same names.
+' These classes hold only the members DBManager calls and hand its SQL on to SQLite through
+' Mono.Data.Sqlite, with the values of its ? placeholders in order; the database file is made from
+' stubs/LorroLia/ZIMOSWDB.sql. Declared in the part's own source, they are taken before
+' System.Data's classes of the same names.
 Namespace Global.System.Data.OleDb
 
     Friend Class OleDbConnection
@@ -27,6 +28,7 @@ Namespace Global.System.Data.OleDb
 
         Public Property Connection As OleDbConnection
         Public Property CommandText As String
+        Public ReadOnly Property Parameters As New OleDbParameterCollection
 
         Public Sub New()
         End Sub
@@ -36,7 +38,11 @@ Namespace Global.System.Data.OleDb
         End Sub
 
         Friend Function SqliteBefehl() As Global.Mono.Data.Sqlite.SqliteCommand
-            Return New Global.Mono.Data.Sqlite.SqliteCommand(CommandText, Connection.Verbindung)
+            Dim befehl As New Global.Mono.Data.Sqlite.SqliteCommand(CommandText, Connection.Verbindung)
+            For Each wert As Object In Parameters.Werte
+                befehl.Parameters.Add(New Global.Mono.Data.Sqlite.SqliteParameter With {.Value = wert})
+            Next
+            Return befehl
         End Function
 
         Public Function ExecuteNonQuery() As Integer
@@ -50,6 +56,17 @@ Namespace Global.System.Data.OleDb
                 Return befehl.ExecuteScalar()
             End Using
         End Function
+
+    End Class
+
+    'Wie bei OleDb zählt nur die Reihenfolge, nicht der Name.
+    Friend Class OleDbParameterCollection
+
+        Friend ReadOnly Werte As New List(Of Object)
+
+        Public Sub AddWithValue(ByVal parameterName As String, ByVal value As Object)
+            Werte.Add(value)
+        End Sub
 
     End Class
 
