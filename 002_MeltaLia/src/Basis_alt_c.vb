@@ -82,6 +82,8 @@ Public Class Basis_alt_c
     ''' Mono never raises DataReceived, so there the port is polled instead.
     ''' </summary>
     Private MonoPoll As New Timers.Timer(5)
+    ' Taken by Sende and by the busy check of recive_data_handler, which timer threads run at once.
+    Private ReadOnly sperre As New Object
 
     ''' <summary>
     ''' Returns the count boxed as Object; transmitted_bytes gives the same value typed as Integer.
@@ -110,8 +112,8 @@ Public Class Basis_alt_c
         End Set
     End Property
     ''' <summary>
-    ''' Polls every 5 ms. Each assignment of True attaches recive_data_handler to Elapsed once more.
-    ''' False stops the timer but does not detach the handler.
+    ''' Polls every 5 ms. recive_data_handler is attached to Elapsed once, however often True is
+    ''' set. False stops the timer but does not detach the handler.
     ''' </summary>
     Public Property AskPortin30ms As Boolean
         Get
@@ -121,6 +123,7 @@ Public Class Basis_alt_c
             AskPort30ms.Enabled = value
             If value Then
                 AskPort30ms.Interval = 5
+                RemoveHandler AskPort30ms.Elapsed, AddressOf recive_data_handler
                 AddHandler AskPort30ms.Elapsed, AddressOf recive_data_handler
                 AskPort30ms.Start()
             Else
@@ -300,6 +303,7 @@ gefunden:
         Dim success As Boolean = False
         success = command_station_equipment_query()
         RaiseEvent Basisgerät_gefunden(Me, success)
+        return_ = success
         Return return_
 
     End Function
@@ -395,7 +399,10 @@ gefunden:
 
             ' ReDim to counter leaves one extra zero byte at the end; decoding stops at EOT before
             ' it reaches that byte.
-            frame__ = CType(decoding_long_frame(frame__, True), Byte())
+            frame__ = CType(decoding_long_frame(frame__, success), Byte())
+            If Not success Then
+                Throw New Exception("CRC-16 der Geräteinfo")
+            End If
 
 
         Catch ex As Exception
@@ -422,20 +429,20 @@ gefunden:
 
         End If
         Log_c.writeALog("Sw" + frame__(7).ToString + "." + frame__(8).ToString)
-        Log_c.writeALog("Can" + (frame__(0) & frame__(1)).ToString)
+        Log_c.writeALog("Can" + (frame__(0) * 256 + frame__(1)).ToString)
         mySW_hauprNr = frame__(7)
         mySW_nebenNr = frame__(8)
-        ' & joins the decimal texts of the two bytes before CShort. Bytes 1 and 23 give "123", so
-        ' 123, not 1 * 256 + 23. Two bytes of 255 give "255255", which makes CShort throw an
-        ' OverflowException outside the Try.
-        myCanNum = CShort(frame__(0) & frame__(1))
+        ' Byte 0 is the high byte: bytes 1 and 23 give 1 * 256 + 23 = 279.
+        myCanNum = frame__(0) * 256 + frame__(1)
         ' The receive handler is attached only now, so it cannot take bytes from replies that the
         ' query reads itself. After this the keep-alive runs every 2500 ms.
+        ' A handler attached by an earlier connect is taken off first, so it runs once per event.
+        RemoveHandler comPort.DataReceived, AddressOf recive_data_handler
         AddHandler comPort.DataReceived, AddressOf recive_data_handler
-        If Type.GetType("Mono.Runtime") IsNot Nothing Then AddHandler MonoPoll.Elapsed, AddressOf recive_data_handler : MonoPoll.Start()
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then RemoveHandler MonoPoll.Elapsed, AddressOf recive_data_handler : AddHandler MonoPoll.Elapsed, AddressOf recive_data_handler : MonoPoll.Start()
         StillAliveTimer.Interval = 2500
         StillAliveTimer.Start()
-        Return False
+        Return True
 error_:
         Return False
     End Function
@@ -633,8 +640,11 @@ error_:
         t_bytes += int
     End Sub
     Public Sub Sende(NutzDataK() As Byte)
-        Dim NutzData As Byte() = encode_short_frame(NutzDataK)
-        writeData(NutzData)
+        ' The keep-alive timer and the receive thread share the sequence ID and the port.
+        SyncLock sperre
+            Dim NutzData As Byte() = encode_short_frame(NutzDataK)
+            writeData(NutzData)
+        End SyncLock
     End Sub
 
     ''' <summary>
@@ -647,7 +657,6 @@ error_:
 
         Dim akframe() As Byte = {(testdata(1) And &H6F) Or &H50, testdata(2), cantoupdate}
         Sende(akframe)
-        AddtoTransmitted(akframe.Length)
     End Sub
 
     ''' <summary>
@@ -775,8 +784,10 @@ error_:
         Dim daten As Byte
         Dim index As Integer
 
-        If process Then Exit Sub
-        process = True
+        SyncLock sperre
+            If process Then Exit Sub
+            process = True
+        End SyncLock
         daten = 0
 
         Static frame_() As Byte
@@ -800,10 +811,15 @@ error_:
                 Do
 
                     ' While no byte is waiting, it polls every 15 ms and adds 50 ms per poll once
-                    ' more than three empty polls have passed in a row.
+                    ' more than three empty polls have passed in a row. After 20 empty polls in a
+                    ' row, about 1.2 s, the unfinished frame is dropped.
                     If comPort.BytesToRead = 0 Then
                         Threading.Thread.Sleep(15)
                         index += 1
+                        If index > 20 Then
+                            process = False
+                            Exit Sub
+                        End If
                         If index > 3 Then
                             Threading.Thread.Sleep(50)
                         ElseIf index > 7 Then
@@ -835,7 +851,7 @@ error_:
 
                 ReDim Preserve frame_(frameindex)
                 If frame_(frameindex) <> &H17 Then
-                    Stop
+                    If Debugger.IsAttached Then Stop
                 End If
 
                 DataPool_c.GetInstance.sniff(frame_, DataPool_c.in_out_e.lesen)
@@ -872,31 +888,31 @@ error_:
 
                         Case 1
                             ' kann bearbeitet werden
-                            Stop
+                            If Debugger.IsAttached Then Stop
                         Case Else
 
                             sende_ak_Ebene1(dataframe)
 
-                            Stop 'es kommt fehler
+                            If Debugger.IsAttached Then Stop 'es kommt fehler
                     End Select
                 Case 64
                     Select Case dataframe(2)
                         Case 0
                             sende_ak_Ebene1(dataframe)
                         Case 3 To 6 'diags
-                            Stop
+                            If Debugger.IsAttached Then Stop
                         Case 7
-                            Stop
+                            If Debugger.IsAttached Then Stop
                         Case 8
-                            Stop
+                            If Debugger.IsAttached Then Stop
                         Case 9
-                            Stop
+                            If Debugger.IsAttached Then Stop
                         Case 10 'decoder sw update request
-                            Stop
+                            If Debugger.IsAttached Then Stop
                         Case 11
-                            Stop
+                            If Debugger.IsAttached Then Stop
                         Case 12
-                            Stop
+                            If Debugger.IsAttached Then Stop
 
                         Case 14 'log msgs
                         Case 15
@@ -907,7 +923,7 @@ error_:
 
 
                         Case Else
-                            Stop
+                            If Debugger.IsAttached Then Stop
                     End Select
                 Case 32
                     Select Case dataframe(2)
@@ -927,14 +943,17 @@ error_:
                             sende_ak_Ebene1(dataframe)
                             RaiseEvent GerätDataIncoming(dataframe)
                         Case Else
-                            Stop
+                            If Debugger.IsAttached Then Stop
                     End Select
                 Case 160
-                    Stop
+                    If Debugger.IsAttached Then Stop
             End Select
         Else
 
-            dataframe = decoding_long_frame(data)
+            Dim crc As Boolean
+            dataframe = decoding_long_frame(data, crc)
+            ' A long frame whose CRC-16 does not match is dropped.
+            If Not crc Then Exit Sub
 
             ' Dispatches on byte 4 of the raw frame, not of the decoded one.
             Select Case data(4)
@@ -970,7 +989,7 @@ error_:
     ''' bytes as the CRC-16 high and low bytes. It returns the rest without its first leninfo bytes.
     ''' Example: leninfo 3 with 10 data bytes returns data bytes 3 to 9, which is 7 bytes.
     ''' </summary>
-    Friend Function decoding_long_frame(ByVal xb() As Byte, Optional ByVal crc As Boolean = True)
+    Friend Function decoding_long_frame(ByVal xb() As Byte, Optional ByRef crc As Boolean = True)
         Dim CRC8 As Byte
         Dim CRC16_Hi_ As Byte
         Dim CRC16_Lo_check As Byte
@@ -1112,13 +1131,12 @@ error_:
         frame_(indexS) = EOT
         ReDim Preserve frame_(indexS)
         ' ID is a per-frame sequence byte that wraps from 255 to 0. It advances after the frame is
-        ' built, so every call uses up one value.
+        ' built, so every call uses up one value. The bytes are counted when they are written.
         If ID = &HFF Then
             ID = 0
         Else
             ID += 1
         End If
-        AddtoTransmitted(frame_.Length)
 
         Return frame_
     End Function
@@ -1136,9 +1154,9 @@ error_:
 
         CRC_ = 255
 
-        ' Holds at most 26 unescaped bytes; a longer frame runs past the array and throws.
-        Dim daten_(25) As Byte
-        Dim nutzdaten_(25) As Byte
+        ' Unescaping never makes a frame longer, so the raw length is enough.
+        Dim daten_(frame.Length - 1) As Byte
+        Dim nutzdaten_(frame.Length - 1) As Byte
         daten_.Initialize()
         nutzdaten_.Initialize()
 

@@ -291,6 +291,8 @@ Public Class Controller
         ' Warten stays in place while the background search runs. The completion handler then
         ' picks DecupGefunden or DecoderGefundnen from whether decoder is set.
         Me._momAktivität = State_e.Warten
+        ' A decoder found before must be found again.
+        Me.decoder = Nothing
         Me.bwDecoderSuchen.RunWorkerAsync()
         Me.setSomethingChanged()
     End Function
@@ -322,12 +324,11 @@ Public Class Controller
         Log_c.writeALog("reanimierenMX1Vorbereiten")
         Dim returnVal As Boolean = False
 
-        ' basis is replaced before the port is closed, so int_tryClosePort acts on the new MX1_c
-        ' object.
+        ' The old connection's port is closed before basis is replaced, so the revive can open it.
+        int_tryClosePort()
         Me.basis = New MX1_c(Device_c.DeviceType.MX1)
         Me.basis.myTyp = typ
         Me.basis.Reanimieren_ComPort = comport
-        int_tryClosePort()
         returnVal = Me.basis.UpdateDatenBereitstellen(FW_File)
         Me.setSomethingChanged()
         Return (returnVal)
@@ -391,6 +392,7 @@ Public Class Controller
         Me._momAktivität = State_e.updateBasis
         Me.basis.UpdateFile = FW_File
         Me.basis.UpdateFertig = New Basis_alt_c.UpdateFertig_Delegate(AddressOf Me.int_MX1UpdateFertig_)
+        Me.bwBasisUpdate = New System.ComponentModel.BackgroundWorker
         AddHandler bwBasisUpdate.DoWork, AddressOf basis.Update
         Me.bwBasisUpdate.RunWorkerAsync()
 
@@ -477,12 +479,17 @@ Public Class Controller
 
 
     ''' <summary>
-    ''' Returns False at once on ErrorFlag, without sending anything. Otherwise it sends data items
-    ''' 1 to Count in order, sleeping delay milliseconds between them when delay is set.
+    ''' Returns False at once on ErrorFlag, without sending anything, and ends the transfer as Fertig
+    ''' does. Otherwise it sends data items 1 to Count in order, sleeping delay milliseconds between
+    ''' them when delay is set.
     ''' </summary>
     Private Function int_sendORErr(ByVal returnVal) As Object
         'prüfe ob fehler
-        If returnVal.ErrorFlag = True Then Return False
+        If returnVal.ErrorFlag = True Then
+            Me.basis.AskPortin30ms = False
+            Me._momAktivität = State_e.FahrpulteSucheAbgeschlossen
+            Return False
+        End If
         'gibt es lastframes zum senden
         If Not returnVal.data Is Nothing Then
             For i As Integer = 1 To returnVal.data.Count
@@ -564,10 +571,10 @@ Public Class Controller
     End Sub
 
     Private Sub int_readCVs_Fertig() Handles bwDecoderReadCVs.RunWorkerCompleted
-        ' When reading fails, no file is written and the state stays at leseCVs.
-        If Not Me.cvAuslesenErfolgreich = True Then Exit Sub
+        ' When reading fails, no file is written, and the decoder is ready for the next action.
         Me._momAktivität = State_e.DecoderGefundnen
         Me.setSomethingChanged()
+        If Not Me.cvAuslesenErfolgreich = True Then Exit Sub
         ' Writes the CVs just read from the decoder to the file given to ReadCVs.
         Me.writeDecoderCVToZPP(Me.cvzpp)
         MsgBox("Datei erfolgteich geschreiben " & Me.cvzpp, MsgBoxStyle.Information)

@@ -606,6 +606,7 @@ Public Class Decup_c
         Me.Timer.Interval = 500
         Me.Timer.Enabled = True
         Me.Timer.Start()
+        RemoveHandler Me.Timer.Elapsed, AddressOf timer_tick
         AddHandler Me.Timer.Elapsed, AddressOf timer_tick
 
         If comPort.BytesToRead > 0 Then
@@ -628,10 +629,9 @@ Public Class Decup_c
         Me.Timer.Stop()
     End Sub
     ''' <summary>
-    ''' Lets a byte reported by the base class also end a pending wait.
+    ''' Leaves RXflag alone: only a wait that read its byte itself may end as answered.
     ''' </summary>
     Friend Overrides Sub recive_data_handler()
-        RXflag = True
         MyBase.recive_data_handler()
     End Sub
     ''' <summary>
@@ -657,7 +657,7 @@ Public Class Decup_c
 
     End Function
     Public Overrides Function Reanimieren() As Boolean
-        Stop
+        If Debugger.IsAttached Then Stop
         Me.BlindProgramieren = True
         Me.UpdateDatenBereitstellen(_updateFile)
         Me.DatenLaden()
@@ -809,7 +809,7 @@ alternative:
 
         FileClose(1)
         On Error GoTo 0
-        Return False
+        Return True
 
 
 reset:
@@ -1145,7 +1145,7 @@ temp_HOLEN1:
         For i = 1 To 64
             If abbruch Then
                 abbruch = False
-                Exit Sub
+                GoTo abbruchupdate
             End If
             Me.filepos = filepos + 1
             If Me.filepos > Me.datenende Then
@@ -1244,6 +1244,7 @@ abbruchupdate:
 
 reset_bytecount1:
         Log_c.writeProtokoll(Me.Strings(30))
+        FileClose(1)
         GoTo erfolgreich
 
 acknotok:
@@ -1586,7 +1587,7 @@ reset:
 
         myAnzeigeTyp = typstring
         Me.momFortschritt = 0
-
+        Return True
     End Function
     ''' <summary>
     ''' Reads one EE byte bit by bit. Each of the 8 replies that equals &amp;H1C sets that bit, so
@@ -1676,6 +1677,7 @@ stop_while:
     ''' than 10 missed acks in either phase stop that phase.
     ''' </summary>
     Public Overrides Function ladeSound(decoder As Decoder_c) As Boolean
+        Dim erfolg As Boolean = True
         Try
             Me.momFortschritt = 0
             Dim fgh As Integer = 0
@@ -1724,7 +1726,7 @@ stop_while:
 
 
                 ' The flash data length must be a multiple of 256. A shorter last page makes
-                ' Array.Copy throw, which the Catch below swallows.
+                ' Array.Copy throw, and the Catch below reports the load as failed.
                 Array.Copy(decoder.zpp.Sound_array_Flash, l, sendflashbyte_hi, 0, 256)
                 l = l + 256
 
@@ -1751,6 +1753,7 @@ stop_while:
                 End If
                 If ergebnis > 10 Then
                     MsgBox("Error timeout")
+                    erfolg = False
                     Exit Do
                 End If
                 If sendbyte(3) = 255 Then
@@ -1800,6 +1803,7 @@ stop_while:
                 Loop Until ergebnis > 10
                 If ergebnis > 10 Then
                     MsgBox("Error timeout")
+                    erfolg = False
                     GoTo aus
                 End If
                 writeData(out2, 0, 5)
@@ -1810,6 +1814,7 @@ stop_while:
                 End If
                 If ergebnis > 10 Then
                     MsgBox("Error timeout")
+                    erfolg = False
                     GoTo aus
                 End If
 weiter:
@@ -1819,13 +1824,14 @@ weiter:
                 Me.momFortschritt = temo
             Next
         Catch ex As Exception
-
+            ' A short last page or a transfer error: the sound is not complete.
+            erfolg = False
         End Try
 aus:
         Me.momFortschritt = 0
         comPort.RtsEnable = False
         switchState_(Controller.State_e.DecoderGefundnen)
-        Return True
+        Return erfolg
     End Function
     ''' <summary>
     ''' Writes CV260 to CV263 as CV packets. A missed ack repeats the same CV; more than 10 misses
@@ -1967,6 +1973,7 @@ aus:
         Me.Timer.Interval = timeout
         Me.Timer.Enabled = True
         Me.Timer.Start()
+        RemoveHandler Me.Timer.Elapsed, AddressOf timer_tick
         AddHandler Me.Timer.Elapsed, AddressOf timer_tick
 
         While (Not Me.RXflag)

@@ -44,9 +44,8 @@ Public Class Log_c
     ''' <remarks>für clientzwecke verbleib laufenden programms 
     ''' für Debug dient sofortige ausgabe an Console </remarks>
     Public Shared Sub writeALog(ByVal s As String)
-        ' The path taken depends on _Protokolldelegate while the text goes to _LogDelegate, so set
-        ' both together through setDelegate.
-        If GetInstance._Protokolldelegate Is Nothing Then
+        ' Without a log delegate the text goes to the console.
+        If GetInstance._LogDelegate Is Nothing Then
             Console.WriteLine(s)
         Else
             GetInstance._LogDelegate(s)
@@ -89,7 +88,7 @@ Public Class Log_c
         Try
 
             ' A Nothing p throws inside the Try, and nothing is logged.
-            If GetInstance._Protokolldelegate Is Nothing Then
+            If GetInstance._LogDelegate Is Nothing Then
                 Console.WriteLine(p.ToString)
 
             Else

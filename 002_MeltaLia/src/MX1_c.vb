@@ -17,7 +17,7 @@ Partial Public Class MX1_c
     ''' <param name="gewünschterTyp">Welchen Typ meine Ich MX1 /DM1 </param>
     ''' <remarks>Defaultwert 0 =Unterscheidine anhand der HSEC</remarks>
     Public Sub New(Optional ByVal gewünschterTyp As Device_c.DeviceType = DeviceType.NON)
-        MyBase.New(DeviceType.NON)
+        MyBase.New(gewünschterTyp)
     End Sub
     ''' <summary>
     ''' erstellen d´eines neuens Geräts mit forciertem Handshake Und Portname
@@ -98,10 +98,9 @@ Partial Public Class MX1_c
             ' Polls up to 100 times, sleeping at least 10 ms each time, before giving up.
             Do Until x = 100
                 Threading.Thread.Sleep(10)
-                BootMeG = readExisting()
+                BootMeG = BootMeG + readExisting()
                 x = x + 1
-                ' Each pass keeps only the latest read, so "DDownload" must arrive within a single
-                ' read.
+                ' The reads are joined, so "DDownload" may arrive over several of them.
                 If BootMeG Like "*DDownload*" Then
                     Exit Do
                 End If
@@ -124,11 +123,12 @@ Partial Public Class MX1_c
     End Function
 
     ''' <summary>
-    ''' Loads _updateFile into UpdateArray, then sends it, and always returns True.
+    ''' Loads _updateFile into UpdateArray, then sends it and returns True. A file that can't be
+    ''' loaded sends nothing and returns False.
     ''' </summary>
     Public Overloads Overrides Function Update() As Boolean
 
-        UpdateDatenBereitstellen(_updateFile)
+        If Not UpdateDatenBereitstellen(_updateFile) Then Return False
         sende_update_streamMX1(Nothing)
         Return True
 
@@ -142,6 +142,7 @@ Partial Public Class MX1_c
         DataRecive_Handler = False
         ' Rows start at index 1, so row 0 stays all zero but is still copied into UpdateArray.
         UpdateArrayZeilenAnzahl = 0
+        Dim inputStreamReader As IO.StreamReader = Nothing
         Try
             'Bildrn der Datein struktur
             Dim tempUpdateArray(30000, 20) As Byte 'Size= 30001*21 BYTE
@@ -152,7 +153,6 @@ Partial Public Class MX1_c
             Dim File_path As String
             Dim Hexfile As String
             Dim FileNummer As String
-            Dim inputStreamReader As IO.StreamReader
             Dim FW_Typ As String
             Dim Readline As String
 
@@ -213,7 +213,7 @@ Partial Public Class MX1_c
                 ' throws here and the Catch returns False.
                 If Not Readline.StartsWith(":") Then
                     MsgBox("file tot")
-
+                    inputStreamReader.Close()
                     Return False
                 End If
 
@@ -227,6 +227,9 @@ Partial Public Class MX1_c
                     'wird Also für alle aktionen als seiten head benötigt in dieser section
                     AddrBits = Val("&h" & Mid(Readline, 10, 4))
                     ' An 04 record fills no row, so the next data line reuses this index.
+                    UpdateArrayZeilenAnzahl -= 1
+                ElseIf FileNummer <> "00" Then
+                    ' Other records, such as the start addresses 03 and 05, fill no row either.
                     UpdateArrayZeilenAnzahl -= 1
                 Else
                     Basisgerät_berechne_daten_zeile(Readline, AddrBits, UpdateArrayZeilenAnzahl, tempUpdateArray)
@@ -245,6 +248,7 @@ Partial Public Class MX1_c
         Catch ex As Exception
             MsgBox("Fehler ist aufgetreten genaueres im Schnittstellenprotokoll")
             Log_c.writeALog(ex.ToString)
+            If inputStreamReader IsNot Nothing Then inputStreamReader.Close()
             Return False
         End Try
     End Function
@@ -341,8 +345,11 @@ Partial Public Class MX1_c
             addrBit = 0 + (intextendPage * &H2)
         End If
 
-        ' Always reads 16 data bytes from characters 10 to 41; the length field in characters 2-3
-        ' is not read.
+        ' Reads 16 data bytes from characters 10 to 41. A record with fewer (length field in
+        ' characters 2-3) is filled up with FF, the value of unwritten flash, in place of its
+        ' checksum and the missing bytes.
+        Länge_Byte = Val("&h" & Mid(line, 2, 2))
+        If Länge_Byte < 16 Then line = Mid(line, 1, 9 + 2 * Länge_Byte) & StrDup(32 - 2 * Länge_Byte, "F")
         Db0 = Mid(line, 10, 2)
         Db1 = Mid(line, 12, 2)
         Db2 = Mid(line, 14, 2)

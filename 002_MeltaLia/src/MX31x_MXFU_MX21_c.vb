@@ -118,7 +118,11 @@ Public Class MX31x_MXFU_MX21_c
         Dim testframe() As Byte = New Byte(0) {}
         If (anstoßen = 1) Then
             state = State_e.Update
-            datenbereitstellen_Fahrpult(FWFile)
+            ' A file that can't be read (missing, for another device, a bad line) starts nothing.
+            If datenbereitstellen_Fahrpult(FWFile) = False Then
+                rück.ErrorFlag = True
+                Return rück
+            End If
             anstoßen = 2
             ' The reset takes the row count before the 4 trailing lines are subtracted below, so
             ' progress is measured against the larger count.
@@ -139,7 +143,10 @@ Public Class MX31x_MXFU_MX21_c
             Threading.Thread.Sleep(20)
         ElseIf (anstoßen = 3) Then
             state = State_e.Reanimieren
-            datenbereitstellen_Fahrpult(FWFile)
+            If datenbereitstellen_Fahrpult(FWFile) = False Then
+                rück.ErrorFlag = True
+                Return rück
+            End If
             anstoßen = 2
             datenschreiben(True)
             momFortschritt = 0
@@ -201,6 +208,10 @@ Public Class MX31x_MXFU_MX21_c
                             testframe = New Byte() {&H10, &HF, &H1, &H0, &H27, &H0, &H0, &H20, &H0, &H2, &H0, &H0}
                         ElseIf mygeräteID = 34 Then
                             testframe = New Byte() {&H10, &HF, &H1, &H0, &H27, &H0, &H0, &H20, &H0, &H2, &HFF, &HFF}
+                        Else
+                            ' No range is known for this device (MX21): the transfer stops here.
+                            rück.ErrorFlag = True
+                            Return rück
                         End If
                         schritt = schritt + 1
                     Else
@@ -381,6 +392,7 @@ Public Class MX31x_MXFU_MX21_c
             ' A line that does not start with ":" stops the read and returns False.
             If (Zeile.StartsWith(":") = False) Then
                 MsgBox("file tot")
+                sr.Close()
                 Return False
             End If
             ' Every line read is counted here, including address, start and end records, not only
@@ -453,6 +465,7 @@ Public Class MX31x_MXFU_MX21_c
             End If
 
         Loop Until Zeile Is Nothing
+        sr.Close()
         Return True
     End Function
 
@@ -742,7 +755,7 @@ Public Class MX31x_MXFU_MX21_c
         strTranslate(249) = 117
         strTranslate(214) = 153
         strTranslate(220) = 154
-        strTranslate(163) = 155
+        strTranslate(162) = 155
         strTranslate(163) = 156
         strTranslate(165) = 157
         strTranslate(131) = 159

@@ -188,14 +188,25 @@ Module BaseStation
 
     ''' <summary>
     ''' A long frame: SOH SOH, four header bytes (the fourth says that four bytes lead), the body
-    ''' escaped, a CRC-16 that the back end does not check, EOT.
+    ''' escaped, the CRC-16 (CCITT: start &amp;HFFFF, polynomial &amp;H1021, high byte first) of
+    ''' header and body, escaped, EOT.
     ''' </summary>
     Private Sub SendeLang(ByVal art As Byte, ByVal body As Byte())
-        Dim frame As New List(Of Byte) From {SOH, SOH, &H80, 0, art, 4}
-        For Each b As Byte In body
+        Dim daten As New List(Of Byte) From {&H80, 0, art, 4}
+        daten.AddRange(body)
+        Dim crc As Integer = &HFFFF
+        For Each b As Byte In daten
+            crc = crc Xor (CInt(b) << 8)
+            For i As Integer = 1 To 8
+                If (crc And &H8000) <> 0 Then crc = ((crc << 1) Xor &H1021) And &HFFFF Else crc = (crc << 1) And &HFFFF
+            Next
+        Next
+        daten.AddRange({CByte(crc >> 8), CByte(crc And 255)})
+        Dim frame As New List(Of Byte) From {SOH, SOH}
+        For Each b As Byte In daten
             Escape(frame, b)
         Next
-        frame.AddRange({0, 0, EOT})
+        frame.Add(EOT)
         Sende(frame.ToArray())
     End Sub
 
