@@ -34,13 +34,13 @@ Public Class BaseStationTests
 
     <Fact>
     Public Sub ScanFindsTheBaseAndItsData()
-        Using line As New StandInLine("--model 1 --sw 4.5 --can 7")
+        Using line As New StandInLine("--model 1 --sw 4.5 --can 300")
             Dim c As New Controller
             c.connectTOBasis()
             Assert.True(Verbunden(c))
             Assert.Equal(Device_c.DeviceType.MX1_2000, c.getBasis.getTyp)
             Assert.Equal("MX1 2000", c.getBasis.myAnzeigeTyp)
-            Assert.Equal({4S, 5S, 7S}, {c.getBasis.getSWHauptNr, c.getBasis.getSWNebenNr, c.getBasis.getCanNum})
+            Assert.Equal({4S, 5S, 300S}, {c.getBasis.getSWHauptNr, c.getBasis.getSWNebenNr, c.getBasis.getCanNum})
             c.getBasis.ClosePort()
         End Using
     End Sub
@@ -56,6 +56,13 @@ Public Class BaseStationTests
             Directory.CreateDirectory(DataPool_c.getDataDir)
             DataPool_c.GetInstance.sichereDaten()
             c.getBasis.ClosePort()
+            ' The connection reports its success to its caller and in its event.
+            Dim basis As New MX1_c(StandInLine.Port, IO.Ports.Handshake.None)
+            Dim gemeldet As Boolean = False
+            AddHandler basis.Basisgerät_gefunden, Sub(s, e) gemeldet = e
+            Assert.True(basis.connect())
+            Assert.True(gemeldet)
+            basis.ClosePort()
         End Using
         Dim daten As XElement = XElement.Load(DataPool_c.getDataDir & "\ZIRC.xml").Element("Verbindungsdaten")
         Assert.Equal("2", daten.@Handshake)
@@ -66,6 +73,11 @@ Public Class BaseStationTests
         Dim c As New Controller
         c.connectTOBasis()
         Assert.False(Verbunden(c))
+        ' A base whose device data fail their CRC-16 is not taken.
+        Using line As New StandInLine("--model 2 --sw 3.1 --can 12 --badcrc")
+            Assert.False(Verbinde(c))
+            c.getBasis.ClosePort()
+        End Using
     End Sub
 
     <Fact>
@@ -83,15 +95,36 @@ Public Class BaseStationTests
 
     <Fact>
     Public Sub BaseFirmwareRowsArriveInOrder()
-        ZipInFWDir("MX1FW_EC0408.zip", "mx1_ec.hex", HexText(40))
-        Using line As New StandInLine("--model 2 --sw 3.1 --can 12")
-            Dim c As New Controller
-            Assert.True(Verbinde(c))
-            c.updateMX1("MX1FW_EC0408.zip")
-            Assert.True(StandInLine.Warte(60, Function() c.GlobalProgress = 100))
-            Assert.Equal(HexDaten(40), ZeilenDaten(line.Empfangen("rows.bin")))
-            c.getBasis.ClosePort()
-        End Using
+        ' A short last record and a start address record, as toolchains write them.
+        ZipInFWDir("MX1FW_EC0408.zip", "mx1_ec.hex", HexText(40).Replace(":00000001FF", HexLine(0, 640, {1, 2, 3, 4, 5, 6, 7, 8}) & vbCrLf & HexLine(5, 0, {0, 0, 1, 0}) & vbCrLf & ":00000001FF"))
+        ZipInFWDir("MX1FW_EC0409.zip", "mx1_ec.hex", HexText(4).Replace(":00000001FF", "kaputt"))
+        Dim erwartet As Byte() = HexDaten(40).Concat({1, 2, 3, 4, 5, 6, 7, 8}).Concat(Enumerable.Repeat(CByte(255), 8)).ToArray()
+        ' The GUI may set the protocol delegate alone.
+        Dim protokoll As New Concurrent.ConcurrentQueue(Of String)
+        Log_c.setDelegate = New Log_c.DelegateStruct With {.Protokolldelegate = AddressOf protokoll.Enqueue}
+        Try
+            Log_c.writeProtokoll("Start")
+            Using line As New StandInLine("--model 2 --sw 3.1 --can 12")
+                Dim c As New Controller
+                Assert.True(Verbinde(c))
+                c.updateMX1("MX1FW_EC0408.zip")
+                Assert.True(StandInLine.Warte(60, Function() c.GlobalProgress = 100))
+                Assert.Equal(erwartet, ZeilenDaten(line.Empfangen("rows.bin")))
+                ' After a reconnect, a file with a bad line sends nothing, and the last update does not run again.
+                Assert.True(Verbinde(c))
+                c.updateMX1("MX1FW_EC0409.zip")
+                Threading.Thread.Sleep(3000)
+                Assert.Equal(erwartet, ZeilenDaten(line.Empfangen("rows.bin")))
+                Assert.Single(protokoll, "MX1 Update fertig")
+                Assert.DoesNotContain(protokoll, Function(z) z.StartsWith("MX1 Update abgebrochen"))
+                ' A revive prepared now closes this connection's port first.
+                Dim alt As Basis_alt_c = c.getBasis
+                Assert.True(c.reanimierenMX1Vorbereiten("MX1FW_EC0408.zip", Device_c.DeviceType.MX1EC, StandInLine.Port))
+                Assert.False(alt.isOpen)
+            End Using
+        Finally
+            Log_c.setDelegate = New Log_c.DelegateStruct
+        End Try
     End Sub
 
     <Fact>
@@ -116,6 +149,14 @@ Public Class BaseStationTests
             Assert.False(c.updateFahrbult("mx31_firmware_0532.zip", 3))
             Assert.True(Verbinde(c))
             Suche(c)
+            ' A file for another handheld starts nothing, and the handheld stays ready.
+            ZipInFWDir("mx21_firmware_0211.zip", "mx21_0211.hex", HexText(12))
+            Assert.False(c.updateFahrbult("mx21_firmware_0211.zip", 3))
+            Assert.Equal(Controller.State_e.FahrpulteSucheAbgeschlossen, c.CurrentAction)
+            ' No range is known for an MX21: its update stops after the handshake, with nothing sent.
+            c.updateFahrbult("mx21_firmware_0211.zip", 4)
+            Assert.True(StandInLine.Warte(30, Function() c.CurrentAction = Controller.State_e.FahrpulteSucheAbgeschlossen))
+            Assert.Empty(line.Empfangen("handheld-4.bin"))
             c.updateFahrbult("mx31_firmware_0532.zip", 3)
             Assert.Equal(Controller.State_e.updateFahrpult, c.CurrentAction)
             Assert.True(StandInLine.Warte(60, Function() c.CurrentAction = Controller.State_e.FahrpulteSucheAbgeschlossen))

@@ -132,8 +132,14 @@ Public Class DecoderTests
 
     <Fact>
     Public Sub SearchWithoutDecoderGoesBackToTheProgrammer()
+        Dim c As New Controller
+        Using line As StandInLine = Programmer("zl", "--type 201")
+            Verbinde(c, Device_c.DeviceType.MX31ZLBasis)
+            Assert.True(Gefunden(c))
+            c.getBasis.ClosePort()
+        End Using
+        ' The decoder found before is gone.
         Using line As StandInLine = Programmer("zl", "")
-            Dim c As New Controller
             Verbinde(c, Device_c.DeviceType.MX31ZLBasis)
             Assert.False(Gefunden(c))
             Assert.Null(c.getDecoder)
@@ -196,6 +202,9 @@ Public Class DecoderTests
             Dim ee As Byte() = line.Empfangen("ee.bin")
             Assert.Equal({14, 33, 44}, {ee(28), ee(516), ee(599)})
             Assert.Equal({3, 30, 145, 21}, {ee(0), ee(6), ee(7), ee(259)})
+            ' Flash data that end in a short page are not loaded whole, and the load says so.
+            c.getDecoder.zpp.Sound_array_Flash = New Byte(299) {}
+            Assert.False(c.getDecup.ladeSound(c.getDecoder))
             c.getBasis.ClosePort()
         End Using
     End Sub

@@ -4,10 +4,11 @@
 '
 '   socat pty,raw,echo=0,link=/dev/ttyUSB0 EXEC:"mono BaseStation.exe ARGS"
 '
-' ARGS: --model 1|2|3 (MX1 2000, MX1 EC, MX31ZL base) --sw H.N --can N --out FOLDER
+' ARGS: --model 1|2|3 (MX1 2000, MX1 EC, MX31ZL base) --sw H.N --can N (0 to 65535) --out FOLDER
 '       --handheld TYPE-CAN-H.N (TYPE 33 MX21, 34 MXFU, 35 MX31, 36 MX31ZL; repeatable)
 '       --boot (starts as a base in its boot loader, for the revive)
 '       --nak K (refuses each firmware row K times before it takes it)
+'       --badcrc (long frames carry a wrong CRC-16)
 ' It answers the port scan ("Z" CR), the identification and the handheld search, plays each
 ' handheld's side of an update, revive or language load, and takes the base's own firmware rows.
 ' What it receives is kept in FOLDER: rows.bin (the accepted 21-byte firmware rows, in order) and
@@ -27,7 +28,8 @@ Module BaseStation
     Private ReadOnly ausgabe As Stream = Console.OpenStandardOutput()
     Private ReadOnly eingabe As Stream = Console.OpenStandardInput()
     Private model As Byte = 1
-    Private swHaupt As Byte = 1, swNeben As Byte = 0, canNummer As Byte = 1
+    Private swHaupt As Byte = 1, swNeben As Byte = 0, canNummer As Integer = 1
+    Private crcFalsch As Boolean = False
     Private ordner As String = "."
     Private ReadOnly handhelds As New List(Of Byte())
     Private bootModus As Boolean = False
@@ -48,13 +50,14 @@ Module BaseStation
                 Case "--sw"
                     swHaupt = CByte(args(i + 1).Split("."c)(0))
                     swNeben = CByte(args(i + 1).Split("."c)(1))
-                Case "--can" : canNummer = CByte(args(i + 1))
+                Case "--can" : canNummer = CInt(args(i + 1))
                 Case "--out" : ordner = args(i + 1)
                 Case "--handheld"
                     Dim t As String() = args(i + 1).Split("-"c)
                     handhelds.Add({CByte(t(0)), CByte(t(1)), CByte(t(2).Split("."c)(0)), CByte(t(2).Split("."c)(1))})
                 Case "--boot" : bootModus = True
                 Case "--nak" : nakVorAck = CInt(args(i + 1))
+                Case "--badcrc" : crcFalsch = True
             End Select
         Next
         Directory.CreateDirectory(ordner)
@@ -201,6 +204,7 @@ Module BaseStation
                 If (crc And &H8000) <> 0 Then crc = ((crc << 1) Xor &H1021) And &HFFFF Else crc = (crc << 1) And &HFFFF
             Next
         Next
+        If crcFalsch Then crc = crc Xor 1
         daten.AddRange({CByte(crc >> 8), CByte(crc And 255)})
         Dim frame As New List(Of Byte) From {SOH, SOH}
         For Each b As Byte In daten
@@ -236,7 +240,7 @@ Module BaseStation
             Loop
             SendeKurz(128, {0, fuell})
         ElseIf Gleich(p, &H10, 13, 0) Then
-            SendeLang(13, {0, canNummer, model, 0, 0, 0, 0, swHaupt, swNeben})
+            SendeLang(13, {CByte(canNummer >> 8), CByte(canNummer And 255), model, 0, 0, 0, 0, swHaupt, swNeben})
         ElseIf Gleich(p, &H10, &HE) AndAlso p.Count = 3 Then
             For Each h As Byte() In handhelds.Where(Function(x) x(0) = p(2))
                 SendeLang(14, {h(0), 0, h(1), h(2), h(3), 0, 0, 0, 0, 0, 0, 0})
