@@ -82,7 +82,8 @@ Public Class BaseStationTests
 
     <Fact>
     Public Sub SearchFindsEveryHandheld()
-        Using line As New StandInLine("--model 2 --sw 3.1 --can 12 " & Handhelds)
+        ' The base stalls once in the middle of a frame; the frames after it still count.
+        Using line As New StandInLine("--model 2 --sw 3.1 --can 12 --stall " & Handhelds)
             Dim c As New Controller
             Assert.True(Verbinde(c))
             Suche(c)

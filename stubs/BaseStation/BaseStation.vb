@@ -9,6 +9,7 @@
 '       --boot (starts as a base in its boot loader, for the revive)
 '       --nak K (refuses each firmware row K times before it takes it)
 '       --badcrc (long frames carry a wrong CRC-16)
+'       --stall (before the first handheld search's replies, the start of a frame and 2 s of silence)
 ' It answers the port scan ("Z" CR), the identification and the handheld search, plays each
 ' handheld's side of an update, revive or language load, and takes the base's own firmware rows.
 ' What it receives is kept in FOLDER: rows.bin (the accepted 21-byte firmware rows, in order) and
@@ -30,6 +31,7 @@ Module BaseStation
     Private model As Byte = 1
     Private swHaupt As Byte = 1, swNeben As Byte = 0, canNummer As Integer = 1
     Private crcFalsch As Boolean = False
+    Private stocken As Boolean = False
     Private ordner As String = "."
     Private ReadOnly handhelds As New List(Of Byte())
     Private bootModus As Boolean = False
@@ -58,6 +60,7 @@ Module BaseStation
                 Case "--boot" : bootModus = True
                 Case "--nak" : nakVorAck = CInt(args(i + 1))
                 Case "--badcrc" : crcFalsch = True
+                Case "--stall" : stocken = True
             End Select
         Next
         Directory.CreateDirectory(ordner)
@@ -242,10 +245,16 @@ Module BaseStation
         ElseIf Gleich(p, &H10, 13, 0) Then
             SendeLang(13, {CByte(canNummer >> 8), CByte(canNummer And 255), model, 0, 0, 0, 0, swHaupt, swNeben})
         ElseIf Gleich(p, &H10, &HE) AndAlso p.Count = 3 Then
+            If stocken Then
+                stocken = False
+                Sende({SOH, SOH, &H80, 0, 14})
+                Thread.Sleep(2000)
+            End If
             For Each h As Byte() In handhelds.Where(Function(x) x(0) = p(2))
-                SendeLang(14, {h(0), 0, h(1), h(2), h(3), 0, 0, 0, 0, 0, 0, 0})
+                ' 24 data bytes: with header and CRC-16 the frame is longer than any short frame.
+                SendeLang(14, New Byte() {h(0), 0, h(1), h(2), h(3)}.Concat(New Byte(18) {}).ToArray())
             Next
-            SendeLang(14, {0, 0, 254, 0, 0, 0, 0, 0, 0, 0, 0, 0})
+            SendeLang(14, New Byte() {0, 0, 254}.Concat(New Byte(20) {}).ToArray())
         ElseIf Gleich(p, &H10, &HF, &H40) AndAlso handhelds.Count > 0 Then
             ziel = handhelds(0)(1)
         ElseIf Gleich(p, &H10, &HF, 1, 0, 1, &HFF) Then
