@@ -106,7 +106,10 @@ Module BaseStation
         Loop
         bootModus = False
         Thread.Sleep(250)
-        Sende(Text.Encoding.ASCII.GetBytes("DDownload" & vbCrLf))
+        ' The answer comes in two pieces, as a serial line may deliver it.
+        Sende(Text.Encoding.ASCII.GetBytes("DDown"))
+        Thread.Sleep(50)
+        Sende(Text.Encoding.ASCII.GetBytes("load" & vbCrLf))
     End Sub
 
     ''' <summary>
