@@ -437,9 +437,7 @@ Public Class DatenHandlingSound
         If zeigerE = 0 Then
             zeigerE = &H80
         End If
-        If AnzahlE <> Sound_array_E.Count Then
-            AnzahlE = Sound_array_E.Count
-        End If
+        AnzahlE = Sound_array_E.Count
 
         Dim Stream As System.IO.Stream
         Dim writer As System.IO.BinaryWriter

@@ -381,7 +381,7 @@ Public Class ZSCImg
     End Sub
 
     Public Sub calcImgType(ByVal PicPath As String)
-        If System.IO.File.Exists(PicPath & "\" & File) Then
+        If System.IO.File.Exists(System.IO.Path.Combine(PicPath, File)) Then
 
             Dim ptemp As System.Drawing.Image = System.Drawing.Image.FromFile(System.IO.Path.Combine(PicPath, File))
             ' The order matters. An image under 135x135 is always Tacho, even if it is also under

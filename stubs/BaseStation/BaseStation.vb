@@ -171,6 +171,17 @@ Module BaseStation
         Return CByte(crc)
     End Function
 
+    Private Function Crc16(ByVal daten As IEnumerable(Of Byte)) As Integer
+        Dim crc As Integer = &HFFFF
+        For Each b As Byte In daten
+            crc = crc Xor (CInt(b) << 8)
+            For i As Integer = 1 To 8
+                If (crc And &H8000) <> 0 Then crc = ((crc << 1) Xor &H1021) And &HFFFF Else crc = (crc << 1) And &HFFFF
+            Next
+        Next
+        Return crc
+    End Function
+
     Private Sub Escape(ByVal frame As List(Of Byte), ByVal b As Byte)
         If b = SOH Or b = DLE Or b = EOT Then
             frame.Add(DLE)
@@ -203,13 +214,7 @@ Module BaseStation
     Private Sub SendeLang(ByVal art As Byte, ByVal body As Byte())
         Dim daten As New List(Of Byte) From {&H80, 0, art, 4}
         daten.AddRange(body)
-        Dim crc As Integer = &HFFFF
-        For Each b As Byte In daten
-            crc = crc Xor (CInt(b) << 8)
-            For i As Integer = 1 To 8
-                If (crc And &H8000) <> 0 Then crc = ((crc << 1) Xor &H1021) And &HFFFF Else crc = (crc << 1) And &HFFFF
-            Next
-        Next
+        Dim crc As Integer = Crc16(daten)
         If crcFalsch Then crc = crc Xor 1
         daten.AddRange({CByte(crc >> 8), CByte(crc And 255)})
         Dim frame As New List(Of Byte) From {SOH, SOH}
