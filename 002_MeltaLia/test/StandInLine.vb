@@ -19,6 +19,8 @@ Public Class StandInLine
         Dim exe As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, programm)
         socat = Process.Start(New ProcessStartInfo("socat", "pty,raw,echo=0,link=" & Port & " ""EXEC:mono " & exe & " " & argumente & " --out " & Ordner & """") With {.UseShellExecute = False})
         Warte(10, Function() File.Exists(Port))
+        ' Mono may take seconds to start the stand-in on a busy machine.
+        Warte(30, Function() File.Exists(Path.Combine(Ordner, "bereit")))
         Threading.Thread.Sleep(500)
     End Sub
 

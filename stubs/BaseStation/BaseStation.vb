@@ -13,7 +13,8 @@
 ' It answers the port scan ("Z" CR), the identification and the handheld search, plays each
 ' handheld's side of an update, revive or language load, and takes the base's own firmware rows.
 ' What it receives is kept in FOLDER: rows.bin (the accepted 21-byte firmware rows, in order) and
-' handheld-CAN.bin (the data bytes of the last transfer to that handheld).
+' handheld-CAN.bin (the data bytes of the last transfer to that handheld). An empty file "bereit"
+' there says that it has started.
 Imports System.IO
 Imports System.Threading
 
@@ -64,6 +65,7 @@ Module BaseStation
             End Select
         Next
         Directory.CreateDirectory(ordner)
+        File.WriteAllBytes(Path.Combine(ordner, "bereit"), New Byte() {})
         If bootModus Then
             Dim bootText As New Thread(AddressOf SendeBootText) With {.IsBackground = True}
             bootText.Start()

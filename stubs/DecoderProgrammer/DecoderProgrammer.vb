@@ -12,7 +12,8 @@
 ' The decoder answers Read_EE bit by bit, takes a firmware block after its own start byte, a sound
 ' load (erase, pages) and CV writes. RTS going low resets it, as a decoder without power would.
 ' What it holds is kept in FOLDER: ee.bin (EE bytes, CV n at n - 1), flash.bin (the sound flash)
-' and firmware.bin (the data bytes of the firmware packets it took, in order).
+' and firmware.bin (the data bytes of the firmware packets it took, in order). An empty file
+' "bereit" there says that it has started.
 Imports System.IO
 Imports System.Runtime.InteropServices
 Imports System.Threading
@@ -66,6 +67,7 @@ Module DecoderProgrammer
             Dim leser As New Thread(Sub() LeseLeitungen(lines)) With {.IsBackground = True}
             leser.Start()
         End If
+        File.WriteAllBytes(Path.Combine(ordner, "bereit"), New Byte() {})
         Do
             Dim b As Integer = eingabe.ReadByte()
             If b < 0 Then Exit Do
