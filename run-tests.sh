@@ -15,11 +15,12 @@ export LD_PRELOAD=$PWD/stubs/serial/ptyshim.so
 # RTS and DTR changes reach the decoder programmer stand-in through this FIFO.
 export PTY_LINES=/tmp/ptylines.$$
 export DISPLAY=:${TEST_DISPLAY:-97}
-Xvfb "$DISPLAY" -screen 0 1024x768x24 >/dev/null 2>&1 9>&- &
+# -noreset: when one test process closes its display, the server does not reset while the next opens it.
+Xvfb "$DISPLAY" -screen 0 1024x768x24 -noreset >/dev/null 2>&1 9>&- &
 XVFB=$!
 ( while sleep 0.5; do xdotool key Return >/dev/null 2>&1; done ) 9>&- &
 KEYS=$!
-trap 'kill $KEYS $XVFB 2>/dev/null; rm -f $PTY_LINES' EXIT
+trap 'kill $KEYS $XVFB 2>/dev/null; wait $XVFB || true; rm -f $PTY_LINES' EXIT
 for i in $(seq 50); do xdotool getmouselocation >/dev/null 2>&1 && break; sleep 0.2; done
 # The port scans write to every listed port: they run where /dev/ttyS0, the machine's own port, is
 # hidden behind /dev/null.
