@@ -530,14 +530,14 @@ Public Class DatenHandlingSound
     ''' Returns a new array and leaves data unchanged.
     ''' </summary>
     Private Function reverse(ByVal data() As Byte) As Byte()
-        Dim ygn(data.Length - 1) As Byte
+        Dim reversed(data.Length - 1) As Byte
         Dim p As Integer = data.Length - 1
         For i = 0 To data.Length - 1 Step 1
-            ygn(i) = data(p)
+            reversed(i) = data(p)
             p = p - 1
         Next
 
-        Return ygn
+        Return reversed
     End Function
 
     ''' <summary>
@@ -550,13 +550,13 @@ Public Class DatenHandlingSound
         result(2) = 0
         result(3) = 0
         Dim mask As Integer = 255
-        result(0) = mask And CInt(int)
+        result(0) = mask And int
         int = int >> 8
-        result(1) = mask And CInt(int)
+        result(1) = mask And int
         int = int >> 8
-        result(2) = mask And CInt(int)
+        result(2) = mask And int
         int = int >> 8
-        result(3) = mask And CInt(int)
+        result(3) = mask And int
         int = int >> 8
 
         Return reverse(result)
@@ -672,8 +672,8 @@ Public Class DatenHandlingSound
     ''' </summary>
     Sub WriteCVsetToFile(ByVal setname As CV_c.CVsets, ByVal pfad As String)
 
-        Dim element As System.Text.UnicodeEncoding = New System.Text.UnicodeEncoding
-        Dim xmlt As New System.Xml.XmlTextWriter(pfad, element)
+        Dim encoding As System.Text.UnicodeEncoding = New System.Text.UnicodeEncoding
+        Dim xmlt As New System.Xml.XmlTextWriter(pfad, encoding)
 
         With xmlt
             .Formatting = Xml.Formatting.Indented
