@@ -47,22 +47,19 @@ Public Class DBManager
         myOleDbCommand.CommandText = "select * from " & TabelName
 
         Dim myDataSet As New DataSet
-        Dim myOleDbSelectCommand As New OleDbDataAdapter
-        myOleDbSelectCommand.SelectCommand = myOleDbCommand
-        myOleDbSelectCommand.Fill(myDataSet, TabelName)
+        Dim myOleDbDataAdapter As New OleDbDataAdapter
+        myOleDbDataAdapter.SelectCommand = myOleDbCommand
+        myOleDbDataAdapter.Fill(myDataSet, TabelName)
         'diese Ausgabe in eine Datatable pushen..
-        myOleDbSelectCommand.Fill(tabel)
+        myOleDbDataAdapter.Fill(tabel)
     End Sub
     '##############################################
     'EinfügenMethoden der LocalDB mit SW, Beschreibung und Produktennamen
     Public Sub insertSW(ByVal str As String)
         Dim myOleDbCommand As New OleDbCommand
         myOleDbCommand.Connection = myOleDbConnection
-        Dim myOleDbSelectCommand As New OleDbDataAdapter
-        Dim myDataSet As New DataSet
-        Dim myTableName As String = " (ProduktID, Hnr, Nnr, Rev, Vtxt, stable, FileLink, BeschreibungsID, Datum, InternVersion) "
-        myOleDbCommand.CommandText = "INSERT INTO SWVersion" & myTableName & str
-        myOleDbSelectCommand.SelectCommand = myOleDbCommand
+        Dim myColumns As String = " (ProduktID, Hnr, Nnr, Rev, Vtxt, stable, FileLink, BeschreibungsID, Datum, InternVersion) "
+        myOleDbCommand.CommandText = "INSERT INTO SWVersion" & myColumns & str
         myOleDbCommand.ExecuteNonQuery()
         Me.readAccess()
     End Sub
@@ -72,17 +69,14 @@ Public Class DBManager
                         ByVal InternVersion As String)
         Dim myOleDbCommand As New OleDbCommand
         myOleDbCommand.Connection = myOleDbConnection
-        Dim myOleDbSelectCommand As New OleDbDataAdapter
-        Dim myDataSet As New DataSet
-        Dim myTableName As String = " (ProduktID, Hnr, Nnr, Rev, Vtxt, stable, FileLink, BeschreibungsID, Datum, InternVersion) "
-        myOleDbCommand.CommandText = "INSERT INTO SWVersion" & myTableName & _
+        Dim myColumns As String = " (ProduktID, Hnr, Nnr, Rev, Vtxt, stable, FileLink, BeschreibungsID, Datum, InternVersion) "
+        myOleDbCommand.CommandText = "INSERT INTO SWVersion" & myColumns & _
                                     "VALUES (" & ProduktID & "," & Hnr & "," & Nnr & "," & Rev & ",?," & _
                                     stable.ToString & ",?," & _
                                     BeschreibungsID & "," & Datum & ",?);"
         myOleDbCommand.Parameters.AddWithValue("Vtxt", Vtxt)
         myOleDbCommand.Parameters.AddWithValue("FileLink", FileLink)
         myOleDbCommand.Parameters.AddWithValue("InternVersion", InternVersion)
-        myOleDbSelectCommand.SelectCommand = myOleDbCommand
         myOleDbCommand.ExecuteNonQuery()
         Me.readAccess()
 
@@ -95,18 +89,12 @@ Public Class DBManager
 
         Dim myOleDbCommand As New OleDbCommand
         myOleDbCommand.Connection = myOleDbConnection
-        Dim myOleDbSelectCommand As New OleDbDataAdapter
-        Dim myDataSet As New DataSet
-        Dim myTableName As String = " ( DE, EN, TitelDE, TitelEN) VALUES ('"
-        myOleDbCommand.CommandText = "INSERT INTO Beschreibung" & myTableName & DE & "','" & EN & "','" & TitleDE & "','" & TitleEN & "')"
-        myOleDbSelectCommand.SelectCommand = myOleDbCommand
+        Dim myColumns As String = " ( DE, EN, TitelDE, TitelEN) VALUES ('"
+        myOleDbCommand.CommandText = "INSERT INTO Beschreibung" & myColumns & DE & "','" & EN & "','" & TitleDE & "','" & TitleEN & "')"
         myOleDbCommand.ExecuteNonQuery()
         Me.readAccess()
 
-        Dim myID As Integer = 0
-        myID = getlastID("Beschreibung")
-
-        Return myID
+        Return getlastID("Beschreibung")
     End Function
     Private Sub MaskBeschreibung(ByRef text As String)
         Dim maskText As String = Replace(text, "'", "''") 'Jede ' wird verdoppelt in der Access db
@@ -359,7 +347,7 @@ Public Class DBManager
     Private DBState_ As DBAnzeigeState
     Private WithEvents bwXML As New ComponentModel.BackgroundWorker
     Private Sub downloadXML() Handles bwXML.DoWork
-        Dim SWVersion As String = "\SWVersion.xml"
+        Dim SWVersionXML As String = "\SWVersion.xml"
         Dim BeschreibungsXML As String = "\Beschreibung.xml"
         Dim ProduktTypXML As String = "\ProduktTyp.xml"
         Dim talrotoURL As String = "http://" & My.Settings.UpdateServer & "/update/"
@@ -374,7 +362,7 @@ Public Class DBManager
         If can_ping Then
             Try
                 'überschreiben ist immer ok =) 
-                My.Computer.Network.DownloadFile(talrotoURL & SWVersion, Downloadpath & SWVersion, "", "", False, 100000, True)
+                My.Computer.Network.DownloadFile(talrotoURL & SWVersionXML, Downloadpath & SWVersionXML, "", "", False, 100000, True)
                 My.Computer.Network.DownloadFile(talrotoURL & BeschreibungsXML, Downloadpath & BeschreibungsXML, "", "", False, 100000, True)
                 My.Computer.Network.DownloadFile(talrotoURL & ProduktTypXML, Downloadpath & ProduktTypXML, "", "", False, 100000, True)
             Catch ex As Exception
@@ -409,10 +397,10 @@ Public Class DBManager
         Next
 
         Dim RowList As New Microsoft.VisualBasic.Collection
-        For Rowsornr As Integer = 0 To SWVersion.Count - 1
-            Dim rowNr As ZIMOSWDBDataSet.SWVersionRow = SWVersion.Item(Rowsornr)
-            If rowNr.ProduktID = RCID AndAlso rowNr.Datum <> NewestDate Then
-                RowList.Add(rowNr)
+        For rowIndex As Integer = 0 To SWVersion.Count - 1
+            Dim row As ZIMOSWDBDataSet.SWVersionRow = SWVersion.Item(rowIndex)
+            If row.ProduktID = RCID AndAlso row.Datum <> NewestDate Then
+                RowList.Add(row)
             End If
         Next
 
