@@ -207,8 +207,7 @@ Public Class ZSCImg
     Sub New(ByRef reader As TextReader)
         Dim str As String = ""
 
-        Dim zEnd As Integer = 0
-        Dim AValue As String
+        Dim suffix As String
         Dim mypos As Integer = 0
         While Not (str = "[/Image]")
             str = reader.ReadLine()
@@ -244,8 +243,8 @@ Public Class ZSCImg
                 ' If the suffix is not numeric, the conversion failure is swallowed and SubId
                 ' keeps its earlier value.
                 Try
-                    AValue = Id.Substring(mypos + 1, Id.Length - mypos - 1)
-                    _SubId = Convert.ToInt32(AValue)
+                    suffix = Id.Substring(mypos + 1, Id.Length - mypos - 1)
+                    _SubId = Convert.ToInt32(suffix)
                 Catch ex As Exception
 
                 End Try
@@ -402,7 +401,6 @@ Public Class ZSCImg
 
     Private Function CalcUID(ByVal str As String) As String
         Try
-            Dim MyCrc As New CRC32()
             ' The file is opened read-only and shared for reading, so other readers are not
             ' blocked.
             Dim fs As New System.IO.FileStream(str, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read, 8192)

@@ -115,7 +115,7 @@ Public Class ZSCImgDB
         Try
             'kopieren der Bilddateie in den Zwischenspeicher
             Dim fn As String
-            Dim t As MsgBoxResult
+            Dim answer As MsgBoxResult
             Do
                 fn = Path.GetFileName(file)
                 If IO.File.Exists(file) Then
@@ -126,13 +126,13 @@ Public Class ZSCImgDB
                     End If
                     Return Path.GetFileName(PicPath & "\" & fn)
                 Else
-                    t = MsgBox("Datei nicht gefunden" & file, MsgBoxStyle.AbortRetryIgnore)
-                    If t = MsgBoxResult.Abort Then
+                    answer = MsgBox("Datei nicht gefunden" & file, MsgBoxStyle.AbortRetryIgnore)
+                    If answer = MsgBoxResult.Abort Then
                         Return "Abort"
                     End If
                 End If
-            Loop While t = MsgBoxResult.Retry
-            If t = MsgBoxResult.Ignore Then
+            Loop While answer = MsgBoxResult.Retry
+            If answer = MsgBoxResult.Ignore Then
                 Return "Ignore"
             End If
             Return "Ignore"
@@ -382,18 +382,18 @@ Public Class ZSCImgDB
     Function checkID(ByVal id_Str As String) As Boolean
         Try
             Dim id As Integer = Convert.ToInt32(id_Str)
-            For Each ze In IDlist
-                If ze = id Then
+            For Each freeID In IDlist
+                If freeID = id Then
                     'ID wird nicht verwendet
                     Return True
                 End If
             Next
 
 
-            For Each ze In Piclist
-                If ze.Id = id Then
+            For Each pic In Piclist
+                If pic.Id = id Then
                     'marseage ID wird von .... verwendet
-                    MsgBox("Diese ID wird von " & ze.Name & " belegt und kann somit nicht verwendet werden", MsgBoxStyle.Information)
+                    MsgBox("Diese ID wird von " & pic.Name & " belegt und kann somit nicht verwendet werden", MsgBoxStyle.Information)
                     Return False
                 End If
 
