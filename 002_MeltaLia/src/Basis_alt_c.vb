@@ -100,7 +100,7 @@ Public Class Basis_alt_c
     End Property
 
     Protected _updateFile As String
-    Protected _comportxx As String
+    Protected _reanimierenComPort As String
     Public WriteOnly Property UpdateFile As String
         Set(value As String)
             _updateFile = value
@@ -108,7 +108,7 @@ Public Class Basis_alt_c
     End Property
     Public WriteOnly Property Reanimieren_ComPort As String
         Set(value As String)
-            _comportxx = value
+            _reanimierenComPort = value
         End Set
     End Property
     ''' <summary>

@@ -38,7 +38,7 @@ Partial Public Class MX1_c
     Public Overloads Overrides Function Reanimieren() As Boolean
         'Defaultconnection parameters are:
         '9600 Baud 8 Databits 1 Startbit 1 Stopbit NoParity
-        Dim comPortName As String = _comportxx
+        Dim comPortName As String = _reanimierenComPort
         ClosePort()
 
         comPort = New IO.Ports.SerialPort
@@ -50,7 +50,6 @@ Partial Public Class MX1_c
         If isOpen Then
             ClosePort()
         End If
-        Dim StrTempName As String = comPortName
         PortName = comPortName
         ' Uses 38400 baud, not the 9600 default noted above.
         BaudRate = 38400
@@ -91,8 +90,7 @@ Partial Public Class MX1_c
             ' "DDownload".
             Dim DoDLMsg As Byte() = {97, 115, 100, &HD, &HA, &HD, 68, 111, 119, 110, _
                 108, 111, 97, 100, &HD, &H0}
-            Dim wert As Byte() = DoDLMsg
-            writeData(wert, 0, wert.Length - 1)
+            writeData(DoDLMsg, 0, DoDLMsg.Length - 1)
 
             x = 0
             ' Polls up to 100 times, sleeping at least 10 ms each time, before giving up.
@@ -255,7 +253,7 @@ Partial Public Class MX1_c
     ''' <summary>
     ''' Turns one HEX data line into a 21-byte record at row Zeilen_Anzahl: 0x21, three address
     ''' bytes, 16 data bytes and a sum byte. Characters 4-5 and 6-7 are the high and low address
-    ''' bytes, whatever the names Bytecounter and Page_nr suggest.
+    ''' bytes.
     ''' </summary>
     Private Sub Basisgerät_berechne_daten_zeile(ByVal line As String, _
                                             ByVal intextendPage As Integer, _
@@ -263,14 +261,13 @@ Partial Public Class MX1_c
                                             ByRef Basisgerät_Zeilen_array(,) As Byte)
 
         Dim addrBit As Integer
-        Dim Val_temp As Double
-        Dim addrbit_2 As String
+        Dim AddrLo As Double
+        Dim AddrHiHex As String
 
-        Dim Addrbits As Long
         '---------------------------------------------------------------------------------------------------------------
-        Dim Bytecounter As Double
+        Dim AddrHi As Double
 
-        Dim sumcheck As String
+        Dim AddrHiHexLänge As String
 
         Dim Db0 As String
         Dim Db1 As String
@@ -307,39 +304,34 @@ Partial Public Class MX1_c
         Dim Byte15 As Short
 
         Dim SumByte As Short
-        Dim SumStr As String
-        Dim Hexadecimalwert As String
         Dim Trimm_Byte As String
 
         Dim Länge_Byte As Short
-        Dim Page_nr As String
+        Dim AddrLoHex As String
 
 
-        Page_nr = Mid(line, 6, 2)
-        addrbit_2 = Mid(line, 4, 2)
-        Bytecounter = Val("&h" & addrbit_2)
-        Val_temp = Val("&h" & Page_nr)
+        AddrLoHex = Mid(line, 6, 2)
+        AddrHiHex = Mid(line, 4, 2)
+        AddrHi = Val("&h" & AddrHiHex)
+        AddrLo = Val("&h" & AddrLoHex)
 
         ' Splits the full address (upper word * 0x10000 + line address) into bits 15 and up, bits
         ' 8-14 and bits 0-7. Example: upper word 1 and line address 0x8010 give addrBit 3,
-        ' Bytecounter 0x00 and Val_temp 0x10.
-        If Bytecounter > &H7F Then
-            If Addrbits = 0 Then
-                Addrbits = Zeilen_Anzahl
-            End If
+        ' AddrHi 0x00 and AddrLo 0x10.
+        If AddrHi > &H7F Then
             addrBit = 1 + (intextendPage * &H2) 'hier müsste man noch die datenseiten addresse reigeben und gegebenfalls erhöt oder erniedrigen
 
-            Bytecounter = Bytecounter - &H80 'Start adrress wird um niedertsen bit bereinigt sag ich mal  muss mal mit addr ende abgelichen werden
-            addrbit_2 = Hex(Bytecounter)
+            AddrHi = AddrHi - &H80 'Start adrress wird um niedertsen bit bereinigt sag ich mal  muss mal mit addr ende abgelichen werden
+            AddrHiHex = Hex(AddrHi)
 
-            sumcheck = Len(addrbit_2)
-            Select Case sumcheck
+            AddrHiHexLänge = Len(AddrHiHex)
+            Select Case AddrHiHexLänge
                 Case 0
-                    addrbit_2 = "00"
+                    AddrHiHex = "00"
                 Case 1
-                    addrbit_2 = 0 & Mid(addrbit_2, 1, 1)
+                    AddrHiHex = 0 & Mid(AddrHiHex, 1, 1)
                 Case 2
-                    addrbit_2 = Mid(addrbit_2, 1, 2)
+                    AddrHiHex = Mid(AddrHiHex, 1, 2)
             End Select
         Else
             addrBit = 0 + (intextendPage * &H2)
@@ -386,11 +378,9 @@ Partial Public Class MX1_c
 
         ' Plain sum of record bytes 1 to 19. Record byte 0 is not included, and this is not the
         ' HEX line's own checksum.
-        SumByte = Byte0 + Byte1 + Byte2 + Byte3 + Byte4 + Byte5 + Byte6 + Byte7 + Byte8 + Byte9 + Byte10 + Byte11 + Byte12 + Byte13 + Byte14 + Byte15 + addrBit + Val_temp + Bytecounter
+        SumByte = Byte0 + Byte1 + Byte2 + Byte3 + Byte4 + Byte5 + Byte6 + Byte7 + Byte8 + Byte9 + Byte10 + Byte11 + Byte12 + Byte13 + Byte14 + Byte15 + addrBit + AddrLo + AddrHi
 
-        Hexadecimalwert = Hex(SumByte)
-
-        Trimm_Byte = Hexadecimalwert
+        Trimm_Byte = Hex(SumByte)
 
         Länge_Byte = Len(Trimm_Byte)
         ' Keeping only the last two hex digits takes the sum modulo 256. Example: 0x1A3 becomes
@@ -408,15 +398,14 @@ Partial Public Class MX1_c
                 Trimm_Byte = Mid(Trimm_Byte, 3, 2)
         End Select
         SumByte = Val("&H" & Trimm_Byte)
-        SumStr = Convert.ToString(Chr(33))
         '------------------------------------------------base freigabe------------------------------------------------------------------
         Basisgerät_Zeilen_array(Zeilen_Anzahl, 0) = &H21
         ' Stored as a Byte, so addrBit must stay at most 255, which allows an upper word of at
         ' most 127. Larger words throw OverflowException, and the caller's Catch reports the file
         ' as failed.
         Basisgerät_Zeilen_array(Zeilen_Anzahl, 1) = addrBit ':: Sprungmarken abgehandelt  
-        Basisgerät_Zeilen_array(Zeilen_Anzahl, 2) = Bytecounter
-        Basisgerät_Zeilen_array(Zeilen_Anzahl, 3) = Val_temp
+        Basisgerät_Zeilen_array(Zeilen_Anzahl, 2) = AddrHi
+        Basisgerät_Zeilen_array(Zeilen_Anzahl, 3) = AddrLo
         '------------------------------------------------veränderliche Datensektion für höhere files----------------------------------------------------------------
         Basisgerät_Zeilen_array(Zeilen_Anzahl, 4) = Byte0
         Basisgerät_Zeilen_array(Zeilen_Anzahl, 5) = Byte1
