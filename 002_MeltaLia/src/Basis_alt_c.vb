@@ -210,7 +210,6 @@ Public Class Basis_alt_c
         ' search gives up.
         Dim speeds As String() = {"38400", "9600", "19200", "4800", "2400", "1200"}
 
-        Dim return_ As Boolean
         State = Status_e.Suche_Basisgerät
 
         Dim fail_portopen_exp_occured As Boolean = False
@@ -303,8 +302,7 @@ gefunden:
         Dim success As Boolean = False
         success = command_station_equipment_query()
         RaiseEvent Basisgerät_gefunden(Me, success)
-        return_ = success
-        Return return_
+        Return success
 
     End Function
     ''' <summary>
@@ -362,7 +360,7 @@ gefunden:
             answer_ = decoding_short_frame(answer_, success)
 
             If Not success Then
-                Throw New Exception("CManager Zeile 1043")
+                Throw New Exception("CRC-8 der Antwort")
             End If
 
 
@@ -459,8 +457,8 @@ error_:
             Case Else : Throw New Exception("Es wurde ein nicht gültiger Typ zum Geräte suchen eingesetzt")
         End Select
         Threading.Thread.Sleep(100)
-        Dim xx() As Byte = {&H10, &HE, scan}
-        Sende(xx)
+        Dim suchframe() As Byte = {&H10, &HE, scan}
+        Sende(suchframe)
     End Sub
 
     Public Overridable Function UpdateDatenBereitstellen(FW_file As String)
@@ -652,10 +650,10 @@ error_:
     ''' &amp;H50, which clears bits 4 and 7 and sets bits 4 and 6: &amp;H00 and &amp;H40 give
     ''' &amp;H50, and &amp;H20 gives &amp;H70. The subcode is echoed, and the received ID goes last.
     ''' </summary>
-    Public Sub sende_ak_Ebene1(testdata)
-        Dim cantoupdate As Byte = testdata(0)
+    Public Sub sende_ak_Ebene1(dataframe)
+        Dim absenderID As Byte = dataframe(0)
 
-        Dim akframe() As Byte = {(testdata(1) And &H6F) Or &H50, testdata(2), cantoupdate}
+        Dim akframe() As Byte = {(dataframe(1) And &H6F) Or &H50, dataframe(2), absenderID}
         Sende(akframe)
     End Sub
 
@@ -989,33 +987,33 @@ error_:
     ''' bytes as the CRC-16 high and low bytes. It returns the rest without its first leninfo bytes.
     ''' Example: leninfo 3 with 10 data bytes returns data bytes 3 to 9, which is 7 bytes.
     ''' </summary>
-    Friend Function decoding_long_frame(ByVal xb() As Byte, Optional ByRef crc As Boolean = True)
-        Dim CRC8 As Byte
-        Dim CRC16_Hi_ As Byte
+    Friend Function decoding_long_frame(ByVal frame() As Byte, Optional ByRef crc As Boolean = True)
+        Dim CRC16_Hi_wert As Byte
+        Dim CRC16_Lo_wert As Byte
         Dim CRC16_Lo_check As Byte
         Dim CRC16_Hi_check As Byte
-        Dim daten() As Byte = New Byte(xb.Length) {}
+        Dim daten() As Byte = New Byte(frame.Length) {}
         daten.Initialize()
         Dim index As Int16 = 0
         Dim leninfo As Byte = &HF 'bit 0-3 (0b 0000 1111 = 15)
 
         ' The low nibble of raw byte 5 is the number of leading bytes to drop. It is read before
         ' unescaping, so bytes 2 to 5 must contain no DLE escape for this to hit the right byte.
-        leninfo = leninfo And xb(5)
+        leninfo = leninfo And frame(5)
 
 
         ' Starts at 2 to skip the two SOH bytes. Only EOT ends the loop, so a frame without EOT
         ' runs past the end and throws.
-        For i As Int16 = 2 To xb.Length
-            Dim daten_ As Byte = xb(i)
+        For i As Int16 = 2 To frame.Length
+            Dim daten_ As Byte = frame(i)
             If daten_ = &H10 Then
-                daten(index) = &H20 Xor xb(i + 1)
+                daten(index) = &H20 Xor frame(i + 1)
                 i += 1
             ElseIf daten_ = &H17 Then
                 Exit For
 
             Else
-                daten(index) = xb(i)
+                daten(index) = frame(i)
             End If
             index += 1
         Next
@@ -1024,20 +1022,20 @@ error_:
         CRC16_Lo_check = daten(index - 1)
         ReDim Preserve daten(index - 3)
 
-        ' CRC8 holds the high byte and CRC16_Hi_ the low byte of the running 16-bit CRC. Both
-        ' start at 255 and are compared with the received high and low bytes below.
-        CRC8 = 255
-        CRC16_Hi_ = 255
+        ' The high and low byte of the running 16-bit CRC both start at 255 and are compared with
+        ' the received high and low bytes below.
+        CRC16_Hi_wert = 255
+        CRC16_Lo_wert = 255
 
 
         For Each byte_ In daten
-            byte_ = byte_ Xor CRC8
+            byte_ = byte_ Xor CRC16_Hi_wert
 
-            CRC8 = CRC16_Hi(byte_) Xor CRC16_Hi_
-            CRC16_Hi_ = CRC16_Lo(byte_)
+            CRC16_Hi_wert = CRC16_Hi(byte_) Xor CRC16_Lo_wert
+            CRC16_Lo_wert = CRC16_Lo(byte_)
         Next
 
-        If CRC16_Hi_check = CRC8 And CRC16_Lo_check = CRC16_Hi_ Then
+        If CRC16_Hi_check = CRC16_Hi_wert And CRC16_Lo_check = CRC16_Lo_wert Then
             crc = True
         Else
             crc = False
