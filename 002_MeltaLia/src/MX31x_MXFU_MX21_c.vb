@@ -115,7 +115,7 @@ Public Class MX31x_MXFU_MX21_c
         Static datensatzZaehler As Integer
         Static schritt As Integer
         Static ack As Byte
-        Dim testframe() As Byte = New Byte(0) {}
+        Dim sendeframe() As Byte = New Byte(0) {}
         If (anstoßen = 1) Then
             state = State_e.Update
             ' A file that can't be read (missing, for another device, a bad line) starts nothing.
@@ -164,14 +164,14 @@ Public Class MX31x_MXFU_MX21_c
             Threading.Thread.Sleep(20)
             ' The reanimate start queues two frames: the reanimate frame and this one, added at
             ' the end.
-            testframe = New Byte() {&H10, &HF, &H1, &H0, &H1, 255}
+            sendeframe = New Byte() {&H10, &HF, &H1, &H0, &H1, 255}
         ElseIf (anstoßen = 2) Then
             Select Case schritt
                 Case 1
                     ' Any other reply returns data as Nothing rather than an empty collection, so
                     ' the caller has to handle Nothing.
                     If (letzterFrame(5) = &H2) Then
-                        testframe = New Byte() {&H10, &HF, &H1, &H0, &HA2, &H2, &H0}
+                        sendeframe = New Byte() {&H10, &HF, &H1, &H0, &HA2, &H2, &H0}
                         schritt = schritt + 1
                     Else
                         rück.data = Nothing
@@ -195,7 +195,7 @@ Public Class MX31x_MXFU_MX21_c
                         ElseIf ack >= 64 Then
                             ack -= 64
                         End If
-                        testframe = New Byte() {&H10, &HF, &H1, &H0, &H83, &H2, &H0, ack}
+                        sendeframe = New Byte() {&H10, &HF, &H1, &H0, &H83, &H2, &H0, ack}
                         schritt = schritt + 1
                     Else
                         Return rück
@@ -203,11 +203,11 @@ Public Class MX31x_MXFU_MX21_c
                 Case 3
                     If letzterFrame.Length = 7 And letzterFrame(5) = &H81 Then
                         If mygeräteID = 36 Then 'mx31zl zwei Bytes zu viel 
-                            testframe = New Byte() {&H10, &HF, &H1, &H0, &H27, &H0, &H0, &H20, &H0, &H2, &HFF, &HFF}
+                            sendeframe = New Byte() {&H10, &HF, &H1, &H0, &H27, &H0, &H0, &H20, &H0, &H2, &HFF, &HFF}
                         ElseIf mygeräteID = 35 Then
-                            testframe = New Byte() {&H10, &HF, &H1, &H0, &H27, &H0, &H0, &H20, &H0, &H2, &H0, &H0}
+                            sendeframe = New Byte() {&H10, &HF, &H1, &H0, &H27, &H0, &H0, &H20, &H0, &H2, &H0, &H0}
                         ElseIf mygeräteID = 34 Then
-                            testframe = New Byte() {&H10, &HF, &H1, &H0, &H27, &H0, &H0, &H20, &H0, &H2, &HFF, &HFF}
+                            sendeframe = New Byte() {&H10, &HF, &H1, &H0, &H27, &H0, &H0, &H20, &H0, &H2, &HFF, &HFF}
                         Else
                             ' No range is known for this device (MX21): the transfer stops here.
                             rück.ErrorFlag = True
@@ -215,14 +215,14 @@ Public Class MX31x_MXFU_MX21_c
                         End If
                         schritt = schritt + 1
                     Else
-                        ' When the reply does not match, testframe stays the one-byte placeholder,
+                        ' When the reply does not match, sendeframe stays the one-byte placeholder,
                         ' and that is still queued below.
                         Threading.Thread.Sleep(1)
                     End If
                 Case 4
                     If letzterFrame.Length = 6 Then
                         If letzterFrame(4) = 0 And letzterFrame(5) = 32 Then
-                            testframe = datenschreiben()
+                            sendeframe = datenschreiben()
                         Else : Return rück
                         End If
                     End If
@@ -231,14 +231,14 @@ Public Class MX31x_MXFU_MX21_c
                         If (datensatzZaehler > 15358) Then 'Mit Stellen<7000 Diverse: System.IO.IOException beim Test(Arduino piept)
                             Threading.Thread.Sleep(1)
                         End If
-                        testframe = datenschreiben() 'Kann wohl effektiver werden...
+                        sendeframe = datenschreiben() 'Kann wohl effektiver werden...
                     End If
                     If letzterFrame.Length = 7 AndAlso (letzterFrame(4) = 0 And letzterFrame(5) = 65 And letzterFrame(6) = 0) Then 'Flash Ende anweisung
                         ' On success two frames are queued: this one directly and the closing
                         ' frame through the common add below.
-                        testframe = New Byte() {&H10, &HF, &H1, &H0, &H83, &H2, &H0, &HFF}
-                        rück.data.Add(testframe)
-                        testframe = New Byte() {&H10, &HF, &H0, &H0, &H82, &H3, &H0}
+                        sendeframe = New Byte() {&H10, &HF, &H1, &H0, &H83, &H2, &H0, &HFF}
+                        rück.data.Add(sendeframe)
+                        sendeframe = New Byte() {&H10, &HF, &H0, &H0, &H82, &H3, &H0}
                         rück.Fertig = True
                         anstoßen = 1
                         UpdateFertig_()
@@ -250,7 +250,7 @@ Public Class MX31x_MXFU_MX21_c
         ' is queued and the step is undone, so the same step runs again.
         If ModCanAus Then
             Threading.Thread.Sleep(10)
-            rück.data.Add(testframe)
+            rück.data.Add(sendeframe)
         Else
             schritt = schritt - 1
         End If
@@ -310,7 +310,7 @@ Public Class MX31x_MXFU_MX21_c
     Function datenbereitstellen_Fahrpult(ByVal FW_name As String)
         UpdateArrayZeilenAnzahl = 0
         clearFWtemp()
-        Dim zzz As ULong = 0
+        Dim Zeilenzähler As ULong = 0
         ' "non" and "" return False before anything is read. The row count and FWtemp are already
         ' cleared at that point.
         If FW_name = "non" Then
@@ -381,12 +381,12 @@ Public Class MX31x_MXFU_MX21_c
 
 
 
-        Dim Zeilenanzahl As Long
+        Dim Zeichenposition As Long
         Dim l As Long
         Dim ob As Byte
 
-        Dim Schreibbytecount As Long
-        Dim LachtHeile As Long
+        Dim Schreibadresse As Long
+        Dim Endadresse As Long
         Do
             Zeile = sr.ReadLine()
             ' A line that does not start with ":" stops the read and returns False.
@@ -407,7 +407,7 @@ Public Class MX31x_MXFU_MX21_c
             ' the record type, and data starts at 10.
             If (Val("&h" & Mid(Zeile, 8, 2)) = 4) Then
                 Data_Segment = Val("&h" & Mid(Zeile, 10, 4))
-                LachtHeile = 0
+                Endadresse = 0
 
             End If
 
@@ -426,18 +426,18 @@ Public Class MX31x_MXFU_MX21_c
                 If l < 0 Then
                     l = l + &HFFFFL + 1
                 End If
-                Zeilenanzahl = 10
+                Zeichenposition = 10
                 Dim t(20) As Byte
                 ' Seventeen bytes are taken from character 10 whatever the record's byte count.
                 ' For a 16-byte record index 16 is the checksum; past the line end Mid returns ""
                 ' and Val gives 0. Only indexes 0 to 15 are sent by datenschreiben.
                 For i As Byte = 0 To 16
 
-                    Dim hinzu As Byte = Val("&h" & Mid(Zeile, Zeilenanzahl, 2))
+                    Dim hinzu As Byte = Val("&h" & Mid(Zeile, Zeichenposition, 2))
                     UpdateArray(ArrayNr, i) = hinzu
                     t(i) = hinzu
 
-                    Zeilenanzahl = Zeilenanzahl + 2
+                    Zeichenposition = Zeichenposition + 2
 
 
                     If (Zeile Like "*FDF79C*") Then
@@ -447,21 +447,21 @@ Public Class MX31x_MXFU_MX21_c
                 ArrayNr = ArrayNr + 1
 
                 Dim tz As String = "&h" & Mid(Zeile, 4, 4)
-                Schreibbytecount = CLng(Val(tz))
-                If Schreibbytecount < 0 Then
-                    Schreibbytecount = Schreibbytecount + &HFFFF + 1
+                Schreibadresse = CLng(Val(tz))
+                If Schreibadresse < 0 Then
+                    Schreibadresse = Schreibadresse + &HFFFF + 1
                 End If
 
-                If (Schreibbytecount > LachtHeile) Then
-                    LachtHeile = CLng(Schreibbytecount + Val("&h" & Mid(Zeile, 2, 2)))
+                If (Schreibadresse > Endadresse) Then
+                    Endadresse = CLng(Schreibadresse + Val("&h" & Mid(Zeile, 2, 2)))
                 End If
 
             End If
-            zzz += 1
-            If (zzz = 3585) Then
+            Zeilenzähler += 1
+            If (Zeilenzähler = 3585) Then
                 Threading.Thread.Sleep(1)
 
-                UpdateArrayZeilenAnzahl = CInt(zzz)
+                UpdateArrayZeilenAnzahl = CInt(Zeilenzähler)
             End If
 
         Loop Until Zeile Is Nothing
@@ -569,12 +569,12 @@ Public Class MX31x_MXFU_MX21_c
         ' values 1 to 8 replace the placeholder frame at step 3.
         Static Sprache As Integer = Sprpage
         Static Zeiger As Integer
-        Static canReagan As Byte
+        Static canAdresse As Byte
 
         Dim canNr As Int16
 
 
-        Dim testframe() As Byte
+        Dim sendeframe() As Byte
         If (anstoßen = 1) Then
             If datenbereitstellen_Fahrpult_sprachen(Spr_file) = False Then
                 rück.ErrorFlag = True
@@ -584,19 +584,19 @@ Public Class MX31x_MXFU_MX21_c
             Stufe = 1
             Zeiger = 0
             canNr = myCanNum
-            canReagan = canNr
+            canAdresse = canNr
 
             ' A one-byte zero frame is queued before the start frame.
             rück.data.Add(New Byte() {0})
-            testframe = New Byte() {&H10, &HF, &H1, &H0, &H2, canReagan, mygeräteID} 'Update_Start'
+            sendeframe = New Byte() {&H10, &HF, &H1, &H0, &H2, canAdresse, mygeräteID} 'Update_Start'
             rück.delay = 50
         Else
-            testframe = New Byte() {0}
+            sendeframe = New Byte() {0}
             Select Case Stufe
                 Case 1
                     If (letzterFrame(5) = &H2) Then
 
-                        testframe = New Byte() {&H10, &HF, &H1, &H0, &HA2, &H2, &H0}
+                        sendeframe = New Byte() {&H10, &HF, &H1, &H0, &HA2, &H2, &H0}
                         rück.delay = 50
                         Stufe += 1
 
@@ -615,7 +615,7 @@ Public Class MX31x_MXFU_MX21_c
                         ElseIf ack >= 64 Then
                             ack -= 64
                         End If
-                        testframe = New Byte() {&H10, &HF, &H1, &H0, &H83, &H2, &H0, ack}
+                        sendeframe = New Byte() {&H10, &HF, &H1, &H0, &H83, &H2, &H0, ack}
                         rück.delay = 50
                         Stufe += 1
                     Else
@@ -626,21 +626,21 @@ Public Class MX31x_MXFU_MX21_c
                     If (letzterFrame.Length = 7 And letzterFrame(5) = &H81) Then
                         Select Case Sprache
                             Case 1
-                                testframe = New Byte() {&H10, &HF, &H1, &H0, &H27, &H1, &H8, &H0, &H0, &H8, &H1D, &HB4}
+                                sendeframe = New Byte() {&H10, &HF, &H1, &H0, &H27, &H1, &H8, &H0, &H0, &H8, &H1D, &HB4}
                             Case 2
-                                testframe = New Byte() {&H10, &HF, &H1, &H0, &H27, &H1, &H8, &H80, &H0, &H8, &H9D, &HB4}
+                                sendeframe = New Byte() {&H10, &HF, &H1, &H0, &H27, &H1, &H8, &H80, &H0, &H8, &H9D, &HB4}
                             Case 3
-                                testframe = New Byte() {&H10, &HF, &H1, &H0, &H27, &H1, &H9, &H0, &H0, &H9, &H1D, &HB4}
+                                sendeframe = New Byte() {&H10, &HF, &H1, &H0, &H27, &H1, &H9, &H0, &H0, &H9, &H1D, &HB4}
                             Case 4
-                                testframe = New Byte() {&H10, &HF, &H1, &H0, &H27, &H1, &H9, &H80, &H0, &H9, &H9D, &HB4}
+                                sendeframe = New Byte() {&H10, &HF, &H1, &H0, &H27, &H1, &H9, &H80, &H0, &H9, &H9D, &HB4}
                             Case 5
-                                testframe = New Byte() {&H10, &HF, &H1, &H0, &H27, &H1, &HA, &H0, &H0, &HA, &H1D, &HB4}
+                                sendeframe = New Byte() {&H10, &HF, &H1, &H0, &H27, &H1, &HA, &H0, &H0, &HA, &H1D, &HB4}
                             Case 6
-                                testframe = New Byte() {&H10, &HF, &H1, &H0, &H27, &H1, &HA, &H80, &H0, &HA, &H9D, &HB4}
+                                sendeframe = New Byte() {&H10, &HF, &H1, &H0, &H27, &H1, &HA, &H80, &H0, &HA, &H9D, &HB4}
                             Case 7
-                                testframe = New Byte() {&H10, &HF, &H1, &H0, &H27, &H1, &HB, &H0, &H0, &HB, &H1D, &HB4}
+                                sendeframe = New Byte() {&H10, &HF, &H1, &H0, &H27, &H1, &HB, &H0, &H0, &HB, &H1D, &HB4}
                             Case 8
-                                testframe = New Byte() {&H10, &HF, &H1, &H0, &H27, &H1, &HB, &H80, &H0, &HB, &H9D, &HB4}
+                                sendeframe = New Byte() {&H10, &HF, &H1, &H0, &H27, &H1, &HB, &H80, &H0, &HB, &H9D, &HB4}
                         End Select
                         rück.delay = 50
                         Stufe += 1
@@ -652,7 +652,7 @@ Public Class MX31x_MXFU_MX21_c
                     rück.delay = 0 'Sieht einfacher aus als else
                     If (letzterFrame.Length = 6) Then
                         If (letzterFrame(4) = 0 And letzterFrame(5) = 32) Then
-                            testframe = sprachDatenSchreiben(Zeiger)
+                            sendeframe = sprachDatenSchreiben(Zeiger)
                         Else
                             Thread.Sleep(1)
                             Return rück
@@ -660,7 +660,7 @@ Public Class MX31x_MXFU_MX21_c
                     End If
                     If (letzterFrame.Length = 7 AndAlso (letzterFrame(4) = 0 And letzterFrame(5) = 65 And letzterFrame(6) = 2)) Then 'Datensatz wurde transportiert
 
-                        testframe = sprachDatenSchreiben(Zeiger) 'Kann wohl effektiver werden...Tut es
+                        sendeframe = sprachDatenSchreiben(Zeiger) 'Kann wohl effektiver werden...Tut es
 
                     End If
 
@@ -668,9 +668,9 @@ Public Class MX31x_MXFU_MX21_c
                     If letzterFrame.Length = 7 Then
                         If letzterFrame(4) = 0 And letzterFrame(5) = 65 And letzterFrame(6) = 0 Then 'Erfolgreich
                             Thread.Sleep(1)
-                            testframe = New Byte() {&H10, &HF, &H1, &H0, &H83, &H2, &H0, &HFF}
-                            rück.data.Add(testframe)
-                            testframe = New Byte() {&H10, &HF, &H0, &H0, &H82, &H3, &H0}
+                            sendeframe = New Byte() {&H10, &HF, &H1, &H0, &H83, &H2, &H0, &HFF}
+                            rück.data.Add(sendeframe)
+                            sendeframe = New Byte() {&H10, &HF, &H0, &H0, &H82, &H3, &H0}
                             rück.Fertig = True
                             anstoßen = 1
                         End If
@@ -683,7 +683,7 @@ Public Class MX31x_MXFU_MX21_c
         ' Example: 800 bytes of language data with Zeiger at 200 give 25.
         momFortschritt = CInt(Zeiger / (spr_arr.Length / 100))
         Thread.Sleep(1)
-        rück.data.Add(testframe)
+        rück.data.Add(sendeframe)
         Return rück
     End Function
     ''' <summary>
