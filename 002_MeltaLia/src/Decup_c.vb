@@ -276,15 +276,15 @@ Public Class Decup_c
         Next
 
         DiscardInBuffer()
-        Dim startbyte As Integer
-        startbyte = Read_EE(7)
+        Dim cv8 As Integer
+        cv8 = Read_EE(7)
         Dim decod_ST As Integer
         decod_ST = Read_EE(30000)
-        Log_c.writeALog("CV8 ist :" & startbyte.ToString & "sollte 145 sein!")
+        Log_c.writeALog("CV8 ist :" & cv8.ToString & "sollte 145 sein!")
         Dim decoder_Typ As Device_c.DeviceType = DeviceType.NON
         ' CV8 must read 145. A type of 0 or 256 (timeout from Read_EE) also triggers the slower
         ' search by start byte.
-        If startbyte <> 145 Or decod_ST = 0 Or decod_ST = 256 Then
+        If cv8 <> 145 Or decod_ST = 0 Or decod_ST = 256 Then
             typ_coll.Clear()
             For Each typ As LorroLia.ZIMOSWDBDataSet.ProduktTypRow In LorroLia.DBManager.GetInstance.getProduktIDs(4)
                 typ_coll.Add(typ.ID)
@@ -481,30 +481,26 @@ Public Class Decup_c
             Threading.Thread.Sleep(2)
         Next
         comPort.RtsEnable = True
-        Dim sendbyte(0) As Byte
-        sendbyte(0) = &HEF
-        Dim out() As Byte = sendbyte
+        Dim out() As Byte = {&HEF}
 
         Dim i As Integer = 0
         Dim j As Integer = 0
         Dim trys As Integer = 100
         For i = 1 To trys
             Me.momFortschritt = CInt(i / trys * 100)
-            sendbyte = New Byte() {239}
-            out = sendbyte
+            out = New Byte() {239}
             writeData(out, 0, out.Length)
             Do
             Loop Until comPort.BytesToWrite <= 0
             Threading.Thread.Sleep(1)
-            sendbyte = New Byte() {191}
-            out = sendbyte
+            out = New Byte() {191}
             writeData(out, 0, out.Length)
             Do
             Loop Until comPort.BytesToWrite <= 0
             Threading.Thread.Sleep(1)
         Next
-        For RXbyte As Integer = 1 To typ_coll.Count
-            startbyte = typ_coll.Item(RXbyte)
+        For index As Integer = 1 To typ_coll.Count
+            startbyte = typ_coll.Item(index)
             comPort.DiscardInBuffer()
             RXflag = False
             out = New Byte() {startbyte}
@@ -843,7 +839,7 @@ reset:
         Me.trys = 1
         txcnt = 1
 
-        Dim txbah As Int16 = 100
+        Dim preambleAnzahl As Int16 = 100
 
         comPort.RtsEnable = False
         comPort.DtrEnable = False
@@ -856,23 +852,19 @@ reset:
 
         'Sendebahn freimachen
         comPort.RtsEnable = True
-        Dim sendbyte(0) As Byte
-        sendbyte(0) = &HEF
-        out = sendbyte
+        out = New Byte() {&HEF}
 
         ' 100 pairs of &HEF and &HBF. Each byte is sent completely before the next, because the
         ' empty loop waits for BytesToWrite to reach 0.
-        For n = 1 To txbah
-            Me.momFortschritt = CInt(n / txbah * 100 / 3 + 33)
+        For n = 1 To preambleAnzahl
+            Me.momFortschritt = CInt(n / preambleAnzahl * 100 / 3 + 33)
 
-            sendbyte = New Byte() {239}
-            out = sendbyte
+            out = New Byte() {239}
             writeData(out, 0, out.Length)
             Do
             Loop Until comPort.BytesToWrite <= 0
             Threading.Thread.Sleep(1)
-            sendbyte = New Byte() {191}
-            out = sendbyte
+            out = New Byte() {191}
             writeData(out, 0, out.Length)
             Do
             Loop Until comPort.BytesToWrite <= 0
@@ -1608,10 +1600,10 @@ reset:
         ' 30000 is not an address. It selects command 4, which returns the decoder type byte
         ' instead of an EE cell.
         If EE_Adr = 30000 Then
-            writeData(Convert.ToByte(Chr(4)))
+            writeData(CByte(4))
 
         Else
-            writeData(Convert.ToByte(Chr(1)))
+            writeData(CByte(1))
             writeData(Adr_temp.AdrHi)
             writeData(Adr_temp.AdrLo)
 
@@ -1620,7 +1612,7 @@ reset:
             comPort.DiscardInBuffer()
             ' The first bit is answered without a clock byte; every later bit is requested with
             ' 255.
-            If i > 0 Then writeData(Convert.ToByte(Chr(255)))
+            If i > 0 Then writeData(CByte(255))
             Wait_Ack()
             If Not Me.RXflag Then
                 GoTo stop_while
@@ -1634,10 +1626,10 @@ reset:
 
             Dim CV_temp2 As Integer = 0
             If EE_Adr = 30000 Then
-                writeData(Convert.ToByte(Chr(4)))
+                writeData(CByte(4))
 
             Else
-                writeData(Convert.ToByte(Chr(1)))
+                writeData(CByte(1))
                 writeData(Adr_temp.AdrHi)
                 writeData(Adr_temp.AdrLo)
 
@@ -1645,7 +1637,7 @@ reset:
             For i = 0 To 7
 
                 comPort.DiscardInBuffer()
-                If i > 0 Then writeData(Convert.ToByte(Chr(255)))
+                If i > 0 Then writeData(CByte(255))
                 Wait_Ack()
                 If Not Me.RXflag Then
                     GoTo stop_while
@@ -1680,7 +1672,7 @@ stop_while:
         Dim erfolg As Boolean = True
         Try
             Me.momFortschritt = 0
-            Dim fgh As Integer = 0
+            Dim seitenZähler As Integer = 0
 
             'Schreiben Flash
             Dim l As Integer
@@ -1716,7 +1708,7 @@ stop_while:
                     Return False
                 End If
 
-                fgh = fgh + 1
+                seitenZähler = seitenZähler + 1
                 ' Page header 3, &H55, hi, lo, where lo is the page number modulo 256: l = 512
                 ' gives page 2. hi is raised after page 255 is sent.
                 sendbyte(3) = CByte(l / 256 Mod 256)
@@ -1760,9 +1752,8 @@ stop_while:
                     sendbyte(2) = sendbyte(2) + 1
                 End If
 
-                Dim temp As Integer = CInt(l / (decoder.zpp.Sound_array_Flash.Length / 100))
                 Log_c.writeALog(Me.momFortschritt.ToString)
-                Me.momFortschritt = temp
+                Me.momFortschritt = CInt(l / (decoder.zpp.Sound_array_Flash.Length / 100))
 
             Loop
 
@@ -1772,9 +1763,9 @@ stop_while:
             out2(0) = 2
             out2(1) = &HAA
 
-            Dim ge As Integer = 0
-            For Each typ As CV_c In decoder.zpp.Sound_array_E
-                ge += 1
+            Dim cvZähler As Integer = 0
+            For Each cv As CV_c In decoder.zpp.Sound_array_E
+                cvZähler += 1
                 If Me.abbruch Then
                     Me.abbruch = False
 
@@ -1782,20 +1773,20 @@ stop_while:
 
                 End If
                 Do
-                    If typ.Number = 774 Then
+                    If cv.Number = 774 Then
                         Threading.Thread.Sleep(1)
                     End If
                     ' These CVs are not written from the sound data.
-                    Select Case typ.Number
+                    Select Case cv.Number
                         Case 1, 7, 8, 260, 261, 262, 263
                             Threading.Thread.Sleep(1)
                             GoTo weiter
                     End Select
 
                     ' CV packet: 2, &HAA, AdrHi, AdrLo, value.
-                    out2(2) = typ.AdrHi
-                    out2(3) = typ.AdrLo
-                    out2(4) = typ.Value
+                    out2(2) = cv.AdrHi
+                    out2(3) = cv.AdrLo
+                    out2(4) = cv.Value
                     writeData(out2, 0, 5)
                     Wait_Ack()
                     If Me.RXflag Then Exit Do
@@ -1810,7 +1801,7 @@ stop_while:
                 Wait_Ack()
                 If Not Me.RXflag Then
                     ergebnis = ergebnis + 1
-                    ge = ge - 1
+                    cvZähler = cvZähler - 1
                 End If
                 If ergebnis > 10 Then
                     MsgBox("Error timeout")
@@ -1819,9 +1810,8 @@ stop_while:
                 End If
 weiter:
 
-                Dim temo As Integer = CInt(ge / (decoder.zpp.Sound_array_E.Count / 100))
                 Log_c.writeALog("CV:" & Me.momFortschritt.ToString & "%")
-                Me.momFortschritt = temo
+                Me.momFortschritt = CInt(cvZähler / (decoder.zpp.Sound_array_E.Count / 100))
             Next
         Catch ex As Exception
             ' A short last page or a transfer error: the sound is not complete.
@@ -1874,7 +1864,7 @@ aus:
             Return False
         End Try
 
-        Me.mycolor = Color.FromArgb(CInt(&HC0), CInt(&HFF), CInt(&HC0))
+        Me.mycolor = Color.FromArgb(&HC0, &HFF, &HC0)
         Return True
 
     End Function
@@ -1898,15 +1888,15 @@ aus:
             out2(0) = 2
             out2(1) = &HAA
 
-            Dim ge As Integer = 0
-            For Each typ As CV_c In decoder.zpp.Sound_array_E
+            Dim cvZähler As Integer = 0
+            For Each cv As CV_c In decoder.zpp.Sound_array_E
                 Do
-                    ge += 1
+                    cvZähler += 1
 
-                    If typ.Number = 7 Or typ.Number = 8 Then GoTo weiter
-                    out2(2) = typ.AdrHi
-                    out2(3) = typ.AdrLo
-                    out2(4) = typ.Value
+                    If cv.Number = 7 Or cv.Number = 8 Then GoTo weiter
+                    out2(2) = cv.AdrHi
+                    out2(3) = cv.AdrLo
+                    out2(4) = cv.Value
                     writeData(out2, 0, 5)
                     Wait_Ack()
                     If Me.RXflag Then Exit Do
@@ -1918,8 +1908,7 @@ aus:
                 End If
 weiter:
 
-                Dim temo As Integer = CInt(ge / (decoder.zpp.Sound_array_E.Count / 100))
-                Me.momFortschritt = temo
+                Me.momFortschritt = CInt(cvZähler / (decoder.zpp.Sound_array_E.Count / 100))
 
             Next
         Catch ex As Exception
