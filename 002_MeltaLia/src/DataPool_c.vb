@@ -111,7 +111,7 @@ Public Class DataPool_c
                 ' created if missing.
                 sw = IO.File.AppendText(Me.getDataDir & file)
 
-                sw.WriteLine(Now.AddMilliseconds(0))
+                sw.WriteLine(Now)
                 If in_out = in_out_e.lesen Then
                     sw.Write("Read  ")
                 ElseIf in_out = in_out_e.schreiben Then

@@ -99,9 +99,7 @@ Public Class Device_c
 
             ' This calls Device_c.GetDescription, not EnumHelper.GetDescription, because the class
             ' member is found first.
-            Dim nombre As String = _
-            GetDescription(myTyp)
-            Return nombre
+            Return GetDescription(myTyp)
         End Get
     End Property
     Public ReadOnly Property getmomFortschrit() As Integer
