@@ -343,7 +343,7 @@ gefunden:
                 ReDim Preserve answer_(counter)
                 answer_(counter) = lastbyte
                 counter += 1
-            Loop Until lastbyte = &H17
+            Loop Until lastbyte = EOT
 
             If counter = 0 Then
                 MsgBox("das MX1 kann kein binäres protokoll bitte updaten")
@@ -799,10 +799,10 @@ error_:
 
         ' A frame must start with two SOH (1) bytes. Otherwise the bytes already read are dropped,
         ' and the next call looks for a new 1, 1 pair.
-        If daten = 1 Then
+        If daten = SOH Then
             frame_(0) = daten
             daten = comPort.ReadByte()
-            If daten = 1 Then
+            If daten = SOH Then
                 frame_(1) = daten
                 frameindex = 2
                 index = 0
@@ -835,7 +835,7 @@ error_:
 
                         ' EOT (&H17) ends the frame. It is not stored here but written after the
                         ' loop, so frame_ ends with EOT as decoding_short_frame expects.
-                        If daten = &H17 Then
+                        If daten = EOT Then
                             Exit Do
                         End If
                         frame_(frameindex) = daten
@@ -848,7 +848,7 @@ error_:
                 index = 0
 
                 ReDim Preserve frame_(frameindex)
-                If frame_(frameindex) <> &H17 Then
+                If frame_(frameindex) <> EOT Then
                     If Debugger.IsAttached Then Stop
                 End If
 
@@ -1006,10 +1006,10 @@ error_:
         ' runs past the end and throws.
         For i As Int16 = 2 To frame.Length
             Dim daten_ As Byte = frame(i)
-            If daten_ = &H10 Then
+            If daten_ = DLE Then
                 daten(index) = &H20 Xor frame(i + 1)
                 i += 1
-            ElseIf daten_ = &H17 Then
+            ElseIf daten_ = EOT Then
                 Exit For
 
             Else
